@@ -63,6 +63,11 @@ Public Class TaskRun
         End Using
     End Sub
 
+    ''' <summary>A drawing or chart part around inner, with the prefixes the marks use.</summary>
+    Public Shared Function Part(inner As String) As String
+        Return "<r xmlns:xdr=""http://schemas.openxmlformats.org/drawingml/2006/spreadsheetDrawing"" xmlns:a=""http://schemas.openxmlformats.org/drawingml/2006/main"" xmlns:a14=""http://schemas.microsoft.com/office/drawing/2010/main"" xmlns:c=""http://schemas.openxmlformats.org/drawingml/2006/chart"">" & inner & "</r>"
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Quest.Close()
         Office.CloseOffice()
