@@ -205,4 +205,82 @@ Public Class Exam1Tests
             Assert.Equal({False, True}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q1_14()
+        Using t As New TaskRun("Q1_14")
+            Dim ws = t.Sheets("年間", "1Q", "2Q", "3Q", "4Q")
+            TaskRun.Fill(ws(0), "B13", "=('2Q'!G7-'1Q'!G7)/'1Q'!G7", "B12", "増加率", "B14", "='3Q'!G7-'2Q'!G7/'2Q'!G7", "A13", "1Q - 2Q")
+            Dim colors = {3, 50, 29, 42}
+            For i = 1 To 4
+                ws(i).Tab.ColorIndex = colors(i - 1)
+                ws(i).Tab.ThemeColor = Excel.XlThemeColor.xlThemeColorAccent2 + i - 1
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            ws(0).Tab.ColorIndex = 3
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_15()
+        Dim pic = "<xdr:pic><xdr:blipFill><a:blip><a:extLst><a:ext><a14:imgProps><a14:imgLayer><a14:imgEffect><a14:artisticGlowDiffused/></a14:imgEffect><a14:imgEffect><a14:backgroundRemoval/></a14:imgEffect></a14:imgLayer></a14:imgProps></a:ext></a:extLst></a:blip></xdr:blipFill></xdr:pic>"
+        Using t As New TaskRun("Q1_15", New Dictionary(Of String, String) From {{"xl/drawings/drawing1.xml", TaskRun.Part(pic)}})
+            Dim ps = t.Sheets("案内")(0).PageSetup
+            ps.TopMargin = 99.215 : ps.BottomMargin = 99.215 : ps.LeftMargin = 85.035 : ps.RightMargin = 85.035
+            ps.HeaderMargin = 70.865 : ps.FooterMargin = 70.865
+            Assert.Equal({True, True}, t.Grade())
+            ps.FooterMargin = 70.87
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_16()
+        Using t As New TaskRun("Q1_16")
+            Dim ws = t.Sheets("成績")(0)
+            t.App.ActiveWindow.SplitRow = 13
+            t.App.ActiveWindow.Panes(1).ScrollRow = 24
+            Dim values = "担当者,205000,256021,241200,672152,担当者,385021,325021,346210,879220,担当者,342102,232150,413405,875531,担当者,132520,135256,324150,1248366,担当者,624510,326503,295487,1315310,担当者,235200,369210,235200,636100".Split(","c)
+            For i = 0 To 29
+                Dim c As Excel.Range = ws.Cells(i + 2, i Mod 5 + 2)
+                c.Value = values(i)
+                c.Interior.Color = {&H294549, &HD9D9D9, &HFFFFFF, &HD9D9D9, &HFFFFFF}(i Mod 5)
+                c.Font.Color = If(i Mod 5 = 0, &HFFFFFF, 0)
+                c.Font.Bold = (i Mod 5 = 0 OrElse i Mod 5 = 4)
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            t.App.ActiveWindow.FreezePanes = True
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_17()
+        Using t As New TaskRun("Q1_17")
+            Dim ws = t.Sheets("年間", "1Q")
+            TaskRun.Fill(ws(0), "C3", "='2Q'!G7+'1Q'!G7+'4Q'!G7+'3Q'!G7", "B3", "年間売上")
+            Assert.Equal({True, True}, t.Grade())
+            ws(1).Range("A1").AddComment("田中:確認")
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_18()
+        Using t As New TaskRun("Q1_18")
+            Dim ws = t.Sheets("売上表", "商品一覧")(0)
+            Dim fd As Excel.FormatCondition = ws.Range("I4:I213").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlGreater, "=15000")
+            fd.Font.Color = &H659C
+            fd.Interior.Color = &H9CEBFF
+            fd = ws.Range("C4:C213").FormatConditions.Add(Excel.XlFormatConditionType.xlTextString)
+            fd.Text = "30"
+            fd.Interior.Color = &HCEC7FF
+            ws.Range("E1").Value = "※商品一覧表"
+            ws.Range("E1").Hyperlinks.Add(ws.Range("E1"), "", "商品一覧!A1")
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("C214").FormatConditions.Add(Excel.XlFormatConditionType.xlExpression, Nothing, "=TRUE")
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
 End Class
