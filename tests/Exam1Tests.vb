@@ -283,4 +283,115 @@ Public Class Exam1Tests
             Assert.Equal({False, True}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q1_19()
+        Dim pic = "<xdr:pic><xdr:blipFill><a:blip><a:extLst><a:ext><a14:imgProps><a14:imgLayer><a14:imgEffect><a14:saturation sat=""200000""/></a14:imgEffect><a14:imgEffect><a14:colorTemperature colorTemp=""5300""/></a14:imgEffect></a14:imgLayer></a14:imgProps></a:ext></a:extLst></a:blip></xdr:blipFill></xdr:pic>"
+        Using t As New TaskRun("Q1_19", New Dictionary(Of String, String) From {{"xl/drawings/drawing1.xml", TaskRun.Part(pic)}})
+            Dim ws = t.Sheets("販売数")(0)
+            TaskRun.Fill(ws, "G4", "=MAX(D4:D34)", "F4", "最高販売数")
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("G5").Formula = "=MIN(D4:D34)"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_20()
+        Using t As New TaskRun("Q1_20")
+            Dim ws = t.Sheets("売上")(0)
+            Dim db As Excel.Databar = ws.Range("I3:I8").FormatConditions.AddDatabar()
+            db.MinPoint.Value = 2000000
+            db.MaxPoint.Value = 5000000
+            db.BarColor.ColorIndex = 50
+            db.BarColor.Color = &H84C363
+            For Each n In {"広島", "大阪", "東京", "福岡", "北海道", "名古屋"}
+                t.App.ActiveWorkbook.Names.Add(n, "=売上!$A$1")
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            db.MaxPoint.Type = Excel.XlConditionValueTypes.xlConditionValuePercent
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_21()
+        Using t As New TaskRun("Q1_21")
+            Dim ws = t.Sheets("年間")(0)
+            For r = 6 To 10
+                ws.Range("D" & r).Formula = "=C" & r & "/C$3"
+            Next
+            TaskRun.Fill(ws, "D5", "構成比", "C6", "=SUM('1Q:4Q'!B7)")
+            Dim style = t.App.ActiveWorkbook.Styles.Add("タイトル")
+            style.Font.Color = 5395100
+            style.Font.Name = "HGPｺﾞｼｯｸE"
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("D11").Formula = "=SUM(D6:D10)"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_22()
+        Using t As New TaskRun("Q1_22")
+            Dim csv = IO.Path.Combine(t.Quest.StudyCurrentFolderPath, "1-22.csv")
+            t.Sheets("商品一覧")(0).Range("C19").AddComment("田中:" & vbLf & "目玉商品")
+            IO.File.WriteAllBytes(csv, New Byte(16499) {})
+            Assert.Equal({True, True}, t.Grade())
+            IO.File.WriteAllBytes(csv, New Byte(15999) {})
+            Assert.Equal({False, True}, t.Grade())
+            IO.File.Delete(csv)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_23()
+        Using t As New TaskRun("Q1_23")
+            Dim ws = t.Sheets("売上実績")(0)
+            t.App.ActiveWorkbook.Names.Add("山辺", "=売上実績!$C$13:$F$13")
+            ws.Columns("A").Hidden = True
+            ws.Columns("H:I").Hidden = True
+            Assert.Equal({True, True}, t.Grade())
+            ws.Columns("J").Hidden = True
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_24()
+        Using t As New TaskRun("Q1_24")
+            Dim ws = t.Sheets("1Q", "年間")
+            ws(1).Activate()
+            t.App.ActiveWindow.Zoom = 75
+            t.App.ActiveWindow.View = Excel.XlWindowView.xlPageLayoutView
+            Dim book = t.App.ActiveWorkbook
+            book.CustomViews.Add("縮小表示")
+            ws(0).Activate()
+            Assert.Equal({True}, t.Grade())
+            Assert.Equal("1Q", book.ActiveSheet.Name)
+            ws(1).Activate()
+            t.App.ActiveWindow.Zoom = 100
+            book.CustomViews.Add("縮小表示")
+            Assert.Equal({False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q1_25()
+        Using t As New TaskRun("Q1_25")
+            Dim ws = t.Sheets("キャンペーン")(0)
+            Dim arr = {"福岡", "広島", "大阪", "名古屋", "東京", "北海道"}
+            For r = 0 To 5
+                ws.Cells(r + 4, 1).Value = arr(r)
+                ws.Cells(r + 4, 1).NumberFormat = "#,##0;[赤]-#,##0"
+                ws.Cells(r + 4, 2).Value = #4/10/2011#
+                ws.Cells(r + 4, 2).Text = "2011/4/10"
+            Next
+            ws.Range("B4:B9").Font.Bold = True
+            TaskRun.Fill(ws, "A3", "地区", "B3", "日程")
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("B7").Font.Bold = False
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
 End Class
