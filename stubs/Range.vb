@@ -76,6 +76,10 @@ Namespace Microsoft.Office.Interop.Excel
                     Dim c = a(1) + CInt(RowIndex) - 1
                     Return New Range(Sheet, New List(Of Integer()) From {New Integer() {a(0), c, a(2), c}}, 1)
                 ElseIf Kind = 2 Then
+                    If TypeOf RowIndex Is String Then
+                        Dim p = A1.Parse(CStr(RowIndex))(0)
+                        Return New Range(Sheet, New List(Of Integer()) From {New Integer() {a(0) + p(0) - 1, a(1), a(0) + p(2) - 1, a(3)}}, 2)
+                    End If
                     Dim r = a(0) + CInt(RowIndex) - 1
                     Return New Range(Sheet, New List(Of Integer()) From {New Integer() {r, a(1), r, a(3)}}, 2)
                 End If

@@ -1,0 +1,141 @@
+Imports Excel = Microsoft.Office.Interop.Excel
+
+''' <summary>Exam 2: each task grades right work as right and one mistake as wrong.</summary>
+Public Class Exam2Tests
+
+    <Fact>
+    Public Sub Q2_01()
+        Using t As New TaskRun("Q2_01")
+            Dim ws = t.Sheets("売上")(0)
+            For i = 4 To 34
+                ws.Range("F" & i).Formula = "=IFERROR(E" & i & "/D" & i & ",""判定不可"")"
+                If i Mod 2 = 0 Then ws.Range("F" & i).Interior.Color = 14277081
+            Next
+            ws.Range("F3").Value = "前年比"
+            ws.Range("E4").Value = 19980
+            ws.Range("A3:F34").AutoFilter(3, "=山内　雄介")
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("A3:F34").AutoFilter(5, ">100")
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_02()
+        Using t As New TaskRun("Q2_02")
+            Dim ws = t.Sheets("集計")(0)
+            Dim style = t.App.ActiveWorkbook.Styles.Add("表見出し")
+            style.HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
+            style.Font.Name = "ＭＳ Ｐ明朝"
+            style.Font.Bold = True
+            style.Interior.Color = 13608598
+            ws.Range("B13:E13").Style = style
+            ws.Range("D20:D22").Style = "表見出し"
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("D23").Style = style
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_03()
+        Using t As New TaskRun("Q2_03")
+            Dim ws = t.Sheets("平均", "日本")
+            ws(0).Range("E12").Formula = "=AVERAGE(日本:中国!E12)"
+            ws(1).Activate()
+            t.App.ActiveWindow.View = Excel.XlWindowView.xlPageBreakPreview
+            ws(0).Activate()
+            ws(1).PageSetup.Zoom = 74
+            Assert.Equal({True, True}, t.Grade())
+            ws(1).HPageBreaks.Add(ws(1).Range("A30"))
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_04()
+        Using t As New TaskRun("Q2_04")
+            Dim ws = t.Sheets("実績")(0)
+            Dim cells = {"販売店コード", "大森電機", "荒木　泰明", "13,720", "7,120", "95%", "20110", "上田販売", "大久保　純也", "17,380", "7,900", "104%", "30020", "千田電機販売", "久木田　博", "16,840", "16,630", "102%", "10040", "高橋電化", "野田　恭一郎", "13,270", "19,900", "108%", "30050", "東野システム", "畑　慎之介", "8,740", "7,200", "109%", "20090", "わたなべ通信システム"}
+            For i = 0 To cells.Length - 1
+                ws.Cells(i + 3, i Mod 6 + 1).Value = cells(i)
+            Next
+            Dim icons As Excel.IconSetCondition = ws.Range("F4:F34").FormatConditions.AddIconSetCondition()
+            icons.IconSet.ID = Excel.XlIconSet.xl5Arrows
+            For i = 1 To 5
+                icons.IconCriteria(i).Value = (i - 1) * 20
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            icons.ReverseOrder = True
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_05()
+        Using t As New TaskRun("Q2_05")
+            t.Sheets("担当者別売上集計")
+            Dim chart As Excel.Chart = t.App.ActiveWorkbook.Charts.Add()
+            chart.ChartType = Excel.XlChartType.xlCylinderBarClustered
+            chart.SeriesCollection.NewSeries().Formula = "=SERIES(担当者別売上集計!$B$3,担当者別売上集計!$A$4:$A$9,担当者別売上集計!$B$4:$B$9,1)"
+            Assert.Equal({True, True}, t.Grade())
+            chart.ChartType = Excel.XlChartType.xlXYScatter
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_06()
+        Using t As New TaskRun("Q2_06")
+            Dim ws = t.Sheets("在庫")(0)
+            For Each r In {4, 5}
+                ws.Range("D" & r).Formula = "=IF(E" & r & ">=25,""在庫あり"",IF(E" & r & ">=10,""在庫希少"",""要発注""))"
+            Next
+            TaskRun.Fill(ws, "C4", "1500|1,500", "E4", "25", "D3", "在庫")
+            Assert.Equal({True}, t.Grade())
+            ws.Range("D4").Formula = "=IF(E4>25,""在庫あり"",IF(E4>=10,""在庫希少"",""要発注""))"
+            Assert.Equal({False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_07()
+        Using t As New TaskRun("Q2_07")
+            Dim ws = t.Sheets("調査結果")(0)
+            Dim fc As Excel.FormatCondition = ws.Range("B4:L19").FormatConditions.Add(Excel.XlFormatConditionType.xlExpression, Nothing, "=B4>=5")
+            fc.Font.Color = 255
+            Dim blank = t.App.ActiveWorkbook.Sheets.Add(Before:=ws)
+            Assert.Equal({True, True}, t.Grade())
+            blank.Range("A5").Value = "メモ"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_08()
+        Using t As New TaskRun("Q2_08")
+            Dim ws = t.Sheets("ワイン")(0)
+            ws.Rows(12).Hidden = True
+            ws.Rows("10:22").Hidden = False
+            ws.Range("A1:E1").Font.Bold = True
+            ws.Range("A1:E1").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
+            ws.Range("C2:C27").NumberFormat = "#,##0_ "
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("C15").NumberFormat = "#,##0"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_09()
+        Using t As New TaskRun("Q2_09")
+            Dim art = t.Sheets("工程")(0).Shapes.AddSmartArt(New Microsoft.Office.Core.SmartArtLayout With {.Name = "ボックス循環"}).SmartArt
+            For i = 1 To 4
+                art.Nodes.Add()
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            art.Nodes.Add()
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+End Class
