@@ -46,7 +46,7 @@ Public Class Q2_12
             If zipFolder.Length <= 0 Then Return False
 
             ' Only the first chart part is read. A title on any other chart is not seen.
-            xml.LoadXml(My.Computer.FileSystem.ReadAllText(Path.Combine(zipFolder, "xl\Charts\Chart1.xml")))
+            xml.LoadXml(My.Computer.FileSystem.ReadAllText(Path.Combine(zipFolder, "xl\charts\chart1.xml")))
 
             '縦軸の単位はXMLの中の以下のタグになるので、これをチェックする
             '<c:valAx> -> <c:title> -> <c:tx> ->rich

@@ -18,7 +18,7 @@ Public Class Q3_09
             ' Returning here still runs Finally, so DeleteExcelXML is also called with an empty
             ' path.
             If s.Length <= 0 Then Return False
-            xmldoc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(s, "xl\Charts\Chart1.xml")))
+            xmldoc.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(s, "xl\charts\chart1.xml")))
             Dim bRes As Boolean = False
             ' "//c:title" also matches axis titles. A single matching title passes. If a title
             ' lacks tx, layout or overlay, the lookup gives Nothing, the exception fails the whole

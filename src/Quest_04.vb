@@ -379,7 +379,7 @@ Public Class Q4_13
                 End If
 
                 'Chart1.xmlを読み込み
-                Dim s As String = My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(PathUnzip, "xl\Charts\Chart1.xml"))
+                Dim s As String = My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(PathUnzip, "xl\charts\chart1.xml"))
                 docXml.LoadXml(s)
 
                 Dim sFlg As Boolean = False

@@ -138,4 +138,73 @@ Public Class Exam2Tests
             Assert.Equal({True, False}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q2_10()
+        Using t As New TaskRun("Q2_10")
+            Dim ws = t.Sheets("日本", "アメリカ", "平均")
+            ws(2).Visible = Excel.XlSheetVisibility.xlSheetHidden
+            ws(2).Visible = Excel.XlSheetVisibility.xlSheetVisible
+            Assert.Equal({True, True}, t.Grade())
+            ws(2).Visible = Excel.XlSheetVisibility.xlSheetHidden
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_11()
+        Using t As New TaskRun("Q2_11")
+            Dim props = t.App.ActiveWorkbook.BuiltinDocumentProperties
+            props("Author").Value = "田中花子"
+            props("Manager").Value = "営業部"
+            Assert.Equal({True}, t.Grade())
+            props("Manager").Value = "営業部 "
+            Assert.Equal({False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_12()
+        Dim chart = "<c:valAx><c:title><c:tx><c:rich><a:bodyPr/><a:lstStyle/><a:p><a:r><a:rPr lang=""ja-JP"" altLang=""en-US""/><a:t>千円</a:t></a:r></a:p></c:rich></c:tx></c:title></c:valAx>"
+        Using t As New TaskRun("Q2_12", New Dictionary(Of String, String) From {{"xl/charts/chart1.xml", TaskRun.Part(chart)}})
+            Dim shape = t.Sheets("売上")(0).Shapes.AddChart(Nothing, 0, 0, 340.155, 170.075)
+            Assert.Equal({True, True}, t.Grade())
+            shape.Height = 170.5
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_13()
+        Using t As New TaskRun("Q2_13")
+            Dim sheets = t.Sheets("日本", "中国", "アメリカ")
+            For Each ws In sheets
+                Dim table = ws.Range("A3:L14")
+                For Each edge In {Excel.XlBordersIndex.xlEdgeTop, Excel.XlBordersIndex.xlEdgeLeft, Excel.XlBordersIndex.xlEdgeRight, Excel.XlBordersIndex.xlEdgeBottom, Excel.XlBordersIndex.xlInsideHorizontal}
+                    table.Borders(edge).LineStyle = Excel.XlLineStyle.xlContinuous
+                Next
+                ws.Range("A3:L3").Interior.Color = 9420794
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            sheets(2).Range("M14").Interior.Color = 9420794
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_14()
+        Using t As New TaskRun("Q2_14")
+            Dim ps = t.Sheets("案内")(0).PageSetup
+            t.App.ActiveWindow.View = Excel.XlWindowView.xlPageLayoutView
+            ps.RightHeader = "&D"
+            Dim pic = ps.CenterFooterPicture
+            pic.Filename = IO.Path.Combine(t.Quest.StudyWorkFolderPath, "花.gif")
+            pic.ColorType = Microsoft.Office.Core.MsoPictureColorType.msoPictureGrayscale
+            pic.Brightness = 0.6
+            pic.Contrast = 0.4
+            Assert.Equal({True, True, True}, t.Grade())
+            pic.Contrast = 0.5
+            Assert.Equal({True, True, False}, t.Grade())
+        End Using
+    End Sub
 End Class
