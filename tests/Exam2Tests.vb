@@ -207,4 +207,91 @@ Public Class Exam2Tests
             Assert.Equal({True, True, False}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q2_15()
+        Using t As New TaskRun("Q2_15")
+            Dim ws = t.Sheets("調査結果", "入れ替え")
+            TaskRun.Fill(ws(0), "L1", "単位：時間")
+            ws(0).Range("L1").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
+            For y = 0 To 12
+                For x = 0 To 18
+                    Dim text = If(x = 0 And y = 0, "年齢", If(x = 0 And y = 11, "その他", If(x = 17 And y = 0, "平均", If(x = 17 And y = 11, "2.80", x & "-" & y))))
+                    ws(0).Cells(x + 3, y + 1).Value = text
+                    ws(1).Cells(y + 1, x + 1).Value = text
+                Next
+            Next
+            ws(1).Range("A1:A12").Interior.Color = 166 + 142 * 256 + 218 * 65536
+            ws(1).Range("R1:R12").Interior.Color = 217 + 217 * 256 + 217 * 65536
+            ws(1).Range("B1:Q12").Interior.Color = 0
+            Assert.Equal({True, True}, t.Grade())
+            ws(1).Range("C5").Value = "1.5"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_16()
+        Using t As New TaskRun("Q2_16")
+            Dim ws = t.Sheets("売上管理")(0)
+            t.App.ActiveWorkbook.Names.Add("平成21年売上", "=売上管理!$D$4:$D$34")
+            ws.Range("I3").Formula = "=COUNT(平成21年売上)"
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("I3").Formula = "=COUNTA(平成21年売上)"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_17()
+        Using t As New TaskRun("Q2_17")
+            Dim shapes = t.Sheets("在庫")(0).Shapes
+            Dim oval = shapes.AddShape(Microsoft.Office.Core.MsoAutoShapeType.msoShapeRectangle, 0, 0, 50, 50)
+            oval.Name = "円/楕円 1"
+            oval.AutoShapeType = Microsoft.Office.Core.MsoAutoShapeType.msoShapeRoundedRectangle
+            Dim box = shapes.AddShape(Microsoft.Office.Core.MsoAutoShapeType.msoShapeRoundedRectangle, 0, 0, 50, 50)
+            box.Name = "角丸四角形 2"
+            box.TextFrame2.TextRange.Text = "分類別在庫数"
+            Assert.Equal({True, True}, t.Grade())
+            box.Name = "見出し"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_18()
+        Using t As New TaskRun("Q2_18")
+            Dim ws = t.Sheets("前年比")(0)
+            ws.Range("A14").Value = "※対21年前年度比：105.9%"
+            Assert.Equal({True}, t.Grade())
+            ws.Range("A14").Hyperlinks.Add(ws.Range("A14"), "http://localhost/")
+            Assert.Equal({False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_19()
+        Using t As New TaskRun("Q2_19")
+            Dim ws = t.Sheets("売上")(0)
+            TaskRun.Fill(ws, "F4", "=IFERROR(E4/D4,""判定不可"")", "F3", "前年比", "F5", "=E5/D5", "E4", "19980|19,980")
+            ws.PageSetup.Zoom = False
+            Assert.Equal({True, True}, t.Grade())
+            ws.PageSetup.Zoom = 90
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_20()
+        Using t As New TaskRun("Q2_20")
+            Dim ws = t.Sheets("日程")(0)
+            ws.Range("E12").Value = 35
+            For Each a In {"A4:A8", "A9:A13", "A14:A18"}
+                ws.Range(a).Merge()
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("A9:A13").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
 End Class
