@@ -159,7 +159,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
         ''' <summary>A cell with no rule, or cells whose rules differ, throw as Excel does.</summary>
         Private Function Read(name As String) As Object
-            If L.G("Type", Nothing) Is Nothing Then Throw New InvalidOperationException("no validation")
+            If L.G("Type", Nothing) Is Nothing OrElse L.G("Type", Nothing) Is DBNull.Value Then Throw New InvalidOperationException("no validation")
             Return L.G(name, Nothing)
         End Function
         Public ReadOnly Property Type As Object

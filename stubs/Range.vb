@@ -34,7 +34,7 @@ Namespace Microsoft.Office.Interop.Excel
             Next
         End Function
 
-        ''' <summary>The common value of all cells, else Nothing.</summary>
+        ''' <summary>The common value of all cells, else Null (DBNull), as Excel reports a mixed range.</summary>
         Friend Function Agg(f As Func(Of Integer, Integer, Object)) As Object
             Dim first As Boolean = True, result As Object = Nothing
             For Each rc In CellList()
@@ -43,7 +43,7 @@ Namespace Microsoft.Office.Interop.Excel
                     result = v
                     first = False
                 ElseIf Not Object.Equals(result, v) Then
-                    Return Nothing
+                    Return DBNull.Value
                 End If
             Next
             Return result
@@ -210,7 +210,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Style As Object
             Get
                 Dim n = GetP("Style", "標準")
-                If n Is Nothing Then Return Nothing
+                If n Is DBNull.Value Then Return n
                 Return Sheet.Parent.Styles(CStr(n))
             End Get
             Set(v As Object)
@@ -364,7 +364,7 @@ Namespace Microsoft.Office.Interop.Excel
                         result = v
                         first = False
                     ElseIf Not Object.Equals(result, v) Then
-                        Return Nothing
+                        Return DBNull.Value
                     End If
                 Next
             Next

@@ -38,12 +38,12 @@ Namespace Microsoft.Office.Interop.Excel
             Return b
         End Function
 
-        ''' <summary>Reads a border property over several edges: the common value, else Nothing.</summary>
+        ''' <summary>Reads a border property over several edges: the common value, else Null (DBNull).</summary>
         Friend Function EdgeLink(keys As List(Of String)) As Link
             Return New Link(Function(k, d)
                                 Dim vals = keys.Select(Function(e) If(Edges.ContainsKey(e), Edges(e).GetP(k, d), d)).Distinct().ToList()
                                 If vals.Count = 0 Then Return d
-                                Return If(vals.Count = 1, vals(0), Nothing)
+                                Return If(vals.Count = 1, vals(0), DBNull.Value)
                             End Function,
                             Sub(k, v)
                                 For Each e In keys
@@ -236,7 +236,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Private Function Common(f As Func(Of Border, Object)) As Object
             Dim vals = AllEdges().Select(f).Distinct().ToList()
-            Return If(vals.Count = 1, vals(0), Nothing)
+            Return If(vals.Count = 1, vals(0), DBNull.Value)
         End Function
 
         Public Property LineStyle As Object

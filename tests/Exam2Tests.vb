@@ -294,4 +294,83 @@ Public Class Exam2Tests
             Assert.Equal({True, False}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q2_21()
+        Using t As New TaskRun("Q2_21")
+            Dim ws = t.Sheets("ワイン", "イタリア")
+            For i = 2 To 27
+                ws(0).Range("D" & i).Formula = "=C" & i & "-C" & i & "*$I$1"
+            Next
+            TaskRun.Fill(ws(0), "D1", "卸値", "C2", "1800", "E27", "ロゼ")
+            ws(0).Range("D27").Borders.LineStyle = Excel.XlLineStyle.xlContinuous
+            ws(0).Range("D27").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = Excel.XlLineStyle.xlDot
+            ws(0).Range("A1:F27").AutoFilter(6, "=イタリア")
+            TaskRun.Fill(ws(1), "A1", "品名コード", "B1", "品名", "C1", "種別", "A2", "1007", "B2", "オランシェ", "C2", "スパークリング", "A3", "1017", "B3", "ルグランジェ", "C3", "ロゼ", "A4", "1020", "B4", "キルヒアイス", "C4", "ロゼ")
+            ws(1).Range("A2:C4").Borders.LineStyle = Excel.XlLineStyle.xlContinuous
+            Assert.Equal({True, True}, t.Grade())
+            ws(0).Range("D26").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = Excel.XlLineStyle.xlContinuous
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_22()
+        Using t As New TaskRun("Q2_22")
+            Dim ws = t.Sheets("集計")(0)
+            t.App.ActiveWorkbook.Styles.Add("表見出し").Font.Size = 12
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("B2:C2").Merge()
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_23()
+        Using t As New TaskRun("Q2_23")
+            Dim ws = t.Sheets("目標", "年度別")(0)
+            For i = 4 To 10
+                ws.Range("C" & i).Formula = "=IF(年度別!C" & i & ">=B" & i & ",""達成"",""未達成"")"
+            Next
+            TaskRun.Fill(ws, "C3", "目標達成状況", "B4", "60000")
+            Dim c10 = ws.Range("C10")
+            c10.Borders.LineStyle = Excel.XlLineStyle.xlContinuous
+            c10.Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = Excel.XlLineStyle.xlDouble
+            c10.Borders(Excel.XlBordersIndex.xlEdgeTop).Weight = Excel.XlBorderWeight.xlThick
+            c10.Borders(Excel.XlBordersIndex.xlEdgeBottom).Weight = Excel.XlBorderWeight.xlMedium
+            c10.Borders(Excel.XlBordersIndex.xlEdgeRight).Weight = Excel.XlBorderWeight.xlMedium
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("C7").Interior.Color = 255
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_24()
+        Using t As New TaskRun("Q2_24")
+            Dim pdf = IO.Path.Combine(t.Quest.StudyCurrentFolderPath, "調査結果.pdf")
+            t.Sheets("日本")(0).Range("B8").AddComment("田中:" & vbLf & "睡眠時間が一番短い")
+            IO.File.WriteAllBytes(pdf, New Byte(77000) {})
+            Assert.Equal({True, True}, t.Grade())
+            IO.File.WriteAllBytes(pdf, New Byte(80000) {})
+            Assert.Equal({True, False}, t.Grade())
+            IO.File.Delete(pdf)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q2_25()
+        Using t As New TaskRun("Q2_25")
+            Dim ws = t.Sheets("売上管理")(0)
+            Dim names = t.App.ActiveWorkbook.Names
+            names.Add("担当者名", "=売上管理!$C$4:$C$34")
+            names.Add("平成22年売上", "=売上管理!$E$4:$E$34")
+            names.Add("平成21年売上", "=売上管理!$D$4:$D$34")
+            names.Add("販売店", "=売上管理!$B$4:$B$34")
+            TaskRun.Fill(ws, "I4", "=SUMIF(担当者名,H4,平成22年売上)", "I5", "=SUMIF(担当者名,H5,平成22年売上)", "H4", "荒木泰明")
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("I5").Formula = "=SUMIF(担当者名,H4,平成22年売上)"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
 End Class
