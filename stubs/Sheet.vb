@@ -13,6 +13,7 @@ Namespace Microsoft.Office.Interop.Excel
         Friend ReadOnly Sparks As New List(Of SparklineGroup)
         Friend AutoFilterStore As AutoFilter
         Friend MaxUsedRow As Integer = 1, MaxUsedCol As Integer = 1
+        Private MinUsedRow As Integer = Integer.MaxValue, MinUsedCol As Integer = Integer.MaxValue
         Private ReadOnly _Shapes As New Shapes
         Private ReadOnly _PageSetup As New PageSetup
         Private ReadOnly _Tab As New Tab
@@ -32,16 +33,22 @@ Namespace Microsoft.Office.Interop.Excel
             b = New Bag
             If create Then
                 CellBags(key) = b
+                MinUsedRow = Math.Min(MinUsedRow, r)
+                MinUsedCol = Math.Min(MinUsedCol, c)
                 MaxUsedRow = Math.Max(MaxUsedRow, r)
                 MaxUsedCol = Math.Max(MaxUsedCol, c)
             End If
             Return b
         End Function
 
-        ''' <summary>Reads a border property over several edges: the common value, else Null (DBNull).</summary>
-        Friend Function EdgeLink(keys As List(Of String)) As Link
+        ''' <summary>
+        ''' A border property over several edges: the common value, else Null (DBNull). An edge is
+        ''' shared by the cells on both sides; own reads only the edges set from side ("A": the cell
+        ''' above or left of the line, "B": below or right), as a cell's own border format.
+        ''' </summary>
+        Friend Function EdgeLink(keys As List(Of String), side As String, own As Boolean) As Link
             Return New Link(Function(k, d)
-                                Dim vals = keys.Select(Function(e) If(Edges.ContainsKey(e), Edges(e).GetP(k, d), d)).Distinct().ToList()
+                                Dim vals = keys.Select(Function(e) If(Edges.ContainsKey(e) AndAlso (Not own OrElse side Is Nothing OrElse CBool(Edges(e).GetP("Own" & side, False))), Edges(e).GetP(k, d), d)).Distinct().ToList()
                                 If vals.Count = 0 Then Return d
                                 Return If(vals.Count = 1, vals(0), DBNull.Value)
                             End Function,
@@ -49,6 +56,9 @@ Namespace Microsoft.Office.Interop.Excel
                                 For Each e In keys
                                     If Not Edges.ContainsKey(e) Then Edges(e) = New Bag
                                     Edges(e).SetP(k, v)
+                                    For Each flag In If(side Is Nothing, {"A", "B"}, {side})
+                                        Edges(e).SetP("Own" & flag, True)
+                                    Next
                                 Next
                             End Sub, "")
         End Function
@@ -79,7 +89,8 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public ReadOnly Property UsedRange As Range
             Get
-                Return New Range(Me, New List(Of Integer()) From {New Integer() {1, 1, MaxUsedRow, MaxUsedCol}})
+                If CellBags.Count = 0 Then Return Range("A1")
+                Return New Range(Me, New List(Of Integer()) From {New Integer() {MinUsedRow, MinUsedCol, MaxUsedRow, MaxUsedCol}})
             End Get
         End Property
 
@@ -186,7 +197,10 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
     End Class
 
-    ''' <summary>Stand-in for Excel's Borders: the edges of a range (shared with its neighbours) or a style's borders.</summary>
+    ''' <summary>
+    ''' Stand-in for Excel's Borders: the edges of a range or a style's borders. One edge reads the
+    ''' line shared with the neighbour; the collection reads the range's own border format.
+    ''' </summary>
     Public Class Borders
         Private ReadOnly R As Range, L As Link
         Friend Sub New(r As Range)
@@ -220,16 +234,23 @@ Namespace Microsoft.Office.Interop.Excel
 
         Default Public ReadOnly Property Item(Index As XlBordersIndex) As Border
             Get
-                If R Is Nothing Then Return New Border(L.Child("Borders" & CInt(Index) & "."))
-                Return New Border(R.Sheet.EdgeLink(Keys(Index)))
+                Return Edge(Index, False)
             End Get
         End Property
+
+        Private Function Edge(index As XlBordersIndex, own As Boolean) As Border
+            If R Is Nothing Then Return New Border(L.Child("Borders" & CInt(index) & "."))
+            Dim side As String = Nothing
+            If index = XlBordersIndex.xlEdgeTop OrElse index = XlBordersIndex.xlEdgeLeft Then side = "B"
+            If index = XlBordersIndex.xlEdgeBottom OrElse index = XlBordersIndex.xlEdgeRight Then side = "A"
+            Return New Border(R.Sheet.EdgeLink(Keys(index), side, own))
+        End Function
 
         Private Function AllEdges() As List(Of Border)
             Dim list As New List(Of Border)
             For Each i In New XlBordersIndex() {XlBordersIndex.xlEdgeLeft, XlBordersIndex.xlEdgeTop, XlBordersIndex.xlEdgeBottom, XlBordersIndex.xlEdgeRight, XlBordersIndex.xlInsideVertical, XlBordersIndex.xlInsideHorizontal}
                 If R IsNot Nothing AndAlso i >= XlBordersIndex.xlInsideVertical AndAlso Keys(i).Count = 0 Then Continue For
-                list.Add(Item(i))
+                list.Add(Edge(i, True))
             Next
             Return list
         End Function

@@ -106,7 +106,7 @@ Public Class Exam2Tests
             fc.Font.Color = 255
             Dim blank = t.App.ActiveWorkbook.Sheets.Add(Before:=ws)
             Assert.Equal({True, True}, t.Grade())
-            blank.Range("A5").Value = "メモ"
+            blank.Range("A5:A6").Value = "メモ"
             Assert.Equal({True, False}, t.Grade())
         End Using
     End Sub

@@ -129,4 +129,105 @@ Public Class Exam3Tests
             Assert.Equal({False, True, True}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q3_09()
+        Dim chart = "<c:title><c:tx><c:rich><a:p><a:r><a:t>年間気温</a:t></a:r></a:p></c:rich></c:tx><c:layout/><c:overlay val=""0""/></c:title>"
+        Using t As New TaskRun("Q3_09", New Dictionary(Of String, String) From {{"xl/charts/chart1.xml", TaskRun.Part(chart)}})
+            t.Sheets("気温")
+            Dim sheet As Excel.Chart = t.App.ActiveWorkbook.Charts.Add()
+            sheet.Name = "比較グラフ"
+            sheet.HasTitle = True
+            sheet.Legend.Position = Excel.XlLegendPosition.xlLegendPositionTop
+            Assert.Equal({True, True}, t.Grade())
+            sheet.HasDataTable = True
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_10()
+        Using t As New TaskRun("Q3_10")
+            Dim ws = t.Sheets("Sheet2", "Sheet3", "2010年度", "2011年度")
+            ws(2).Tab.ColorIndex = 55
+            ws(2).Tab.ThemeColor = 5
+            ws(2).Range("A1:B2").Value = 1
+            ws(3).Range("A1:B2").Value = 1
+            Assert.Equal({True, True}, t.Grade())
+            ws(1).Range("A1:A2").Value = "メモ"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_11()
+        Using t As New TaskRun("Q3_11")
+            Dim ws = t.Sheets("入金")(0)
+            For Each pair In "A6=1月3日;B7=月;C8=280;D9=326;E10=82;F11=307,200;G12=25,800;H13=129,600;I14=79,200;J15=処理済;A16=1月8日;B17=日;C18=62;D19=32;E20=133;F21=50,400;G22=18,600;H23=337,200;I24=69,600;J25=未処理;A26=1月20日;B27=金;C28=56;D29=78;E30=367;F31=69,600;G32=73,200;H33=159,600;I34=147,600;J35=処理済;A36=1月31日".Split(";"c)
+                ws.Range(pair.Split("="c)(0)).Value = pair.Split("="c)(1)
+            Next
+            ws.PageSetup.PrintArea = "$A$1:$H$36"
+            Assert.Equal({True, True}, t.Grade())
+            ws.PageSetup.PrintArea = Nothing
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_12()
+        Using t As New TaskRun("Q3_12")
+            Dim before = t.App.SheetsInNewWorkbook
+            Assert.Equal(3, before)
+            t.Sheets("案内")(0).Shapes.AddShape(Microsoft.Office.Core.MsoAutoShapeType.msoShapeRectangle, 0, 0, 9, 9)
+            t.App.SheetsInNewWorkbook = 4
+            Assert.Equal({True, True}, t.Grade())
+            t.App.SheetsInNewWorkbook = 5
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_13()
+        Using t As New TaskRun("Q3_13")
+            Dim ws = t.Sheets("入場")(0)
+            TaskRun.Fill(ws, "G2", "大人入場料", "H2", "1200|1,200", "G3", "子供入場料", "H3", "600")
+            ws.Range("G2:H3").Borders.LineStyle = Excel.XlLineStyle.xlContinuous
+            ws.Range("G2:G3").Interior.Color = 14470546
+            Dim fc As Excel.FormatCondition = ws.Range("J6:J36").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlEqual, "=""未処理""")
+            fc.Font.Bold = True
+            fc.Font.Color = &HFF
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("I2").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = Excel.XlLineStyle.xlContinuous
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_14()
+        Using t As New TaskRun("Q3_14")
+            Dim chart = t.Sheets("観測記録")(0).Shapes.AddChart(-4111).Chart
+            chart.SeriesCollection.NewSeries().Formula = "=SERIES(観測記録!$B$3,観測記録!$A$4:$A$15,観測記録!$B$4:$B$15,1)"
+            chart.SeriesCollection.NewSeries().Formula = "=SERIES(観測記録!$F$3,観測記録!$A$4:$A$15,観測記録!$F$4:$F$15,2)"
+            Assert.Equal({True}, t.Grade())
+            t.App.ActiveWorkbook.Charts.Add()
+            Assert.Equal({False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_15()
+        Using t As New TaskRun("Q3_15")
+            Dim ws = t.Sheets("入金")(0)
+            ws.Columns("C:E").Hidden = True
+            ws.Columns("B:F").Hidden = False
+            Dim win = t.App.ActiveWindow
+            win.SplitColumn = 3
+            win.Panes(1).VisibleRange = ws.Range("A1:C20")
+            win.Panes(2).ScrollColumn = 6
+            win.Panes(2).VisibleRange = ws.Range("F1:K20")
+            Assert.Equal({True, True}, t.Grade())
+            win.Panes(2).ScrollColumn = 10
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
 End Class
