@@ -36,8 +36,8 @@ Public Class Q3_18
                 For Each peBrightness As PictureEffect In sh.Fill.PictureEffects
                     If peBrightness.Type = MsoPictureEffectType.msoEffectBrightnessContrast Then
                         ' Contrast must be exactly 0.2 and brightness exactly -0.2.
-                        ret.AddResult(CDbl(sh.Fill.PictureEffects(1).EffectParameters.Item("Contrast").Value) = 0.2)
-                        ret.AddResult(CDbl(sh.Fill.PictureEffects(1).EffectParameters.Item("Brightness").Value) = -0.2)
+                        ret.AddResult(CDbl(peBrightness.EffectParameters.Item("Contrast").Value) = 0.2)
+                        ret.AddResult(CDbl(peBrightness.EffectParameters.Item("Brightness").Value) = -0.2)
                         flg = True
                         Exit For
                     End If

@@ -230,4 +230,81 @@ Public Class Exam3Tests
             Assert.Equal({True, False}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q3_16()
+        Using t As New TaskRun("Q3_16")
+            Dim ws = t.Sheets("成績")(0)
+            For Each a In {"I9", "I18"}
+                Dim note = ws.Range(a).AddComment("田中:" & vbLf & "平均以上")
+                note.Author = "田中"
+                note.Shape.Fill.BackColor.RGB = 13434879
+            Next
+            ws.Range("I18").Value = 0.113
+            For i = 4 To 23
+                ws.Cells(i, 1).Value = 1001 + i - 4
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("I18").Comment.Visible = True
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_17()
+        Using t As New TaskRun("Q3_17")
+            Dim ws = t.Sheets("路線")(0)
+            ws.Range("B4:B59").NumberFormat = "@""線"""
+            ws.Range("I1").NumberFormat = "yyyy/mm/dd""現在"""
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("B40").NumberFormat = "@"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_18()
+        Using t As New TaskRun("Q3_18")
+            Dim shapes = t.Sheets("写真")(0).Shapes
+            Dim first = shapes.AddPicture("a.jpg", False, True, 0, 0, 156.45, 120.75)
+            first.Rotation = 90
+            Dim effects = shapes.AddPicture("b.jpg", False, True, 0, 0, 100, 100).Fill.PictureEffects
+            effects.Insert(Microsoft.Office.Core.MsoPictureEffectType.msoEffectSharpenSoften)
+            Dim bc = effects.Insert(Microsoft.Office.Core.MsoPictureEffectType.msoEffectBrightnessContrast).EffectParameters
+            bc.Item("Contrast").Value = 0.2
+            bc.Item("Brightness").Value = -0.2
+            Assert.Equal({True, True}, t.Grade())
+            bc.Item("Brightness").Value = 0.2
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_19()
+        Using t As New TaskRun("Q3_19")
+            Dim ws = t.Sheets("価格")(0)
+            ws.Range("C4:C13").NumberFormat = "[$$-409]#,##0"
+            ws.Range("E4:E13").NumberFormat = "$#,##0;-$#,##0"
+            For i = 4 To 13
+                ws.Range("F" & i).Formula = "=E" & i & "*$F$1"
+            Next
+            TaskRun.Fill(ws, "F3", "優待価格（円）", "E4", "=C4*(1-D4)")
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("F13").NumberFormat = "$#,##0"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_20()
+        Using t As New TaskRun("Q3_20")
+            Dim ws = t.Sheets("求人")(0)
+            ws.Range("A3:F20").AutoFilter(2, "=営業")
+            ws.AutoFilterMode = False
+            t.App.ActiveWorkbook.SaveAs(IO.Path.Combine(t.Quest.StudyCurrentFolderPath, "求人情報.xls"))
+            Assert.Equal({True, True}, t.Grade())
+            t.App.ActiveWorkbook.SaveAs(IO.Path.Combine(t.Quest.StudyCurrentFolderPath, "求人情報.xlsx"))
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
 End Class
