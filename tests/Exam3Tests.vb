@@ -307,4 +307,96 @@ Public Class Exam3Tests
             Assert.Equal({True, False}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q3_21()
+        Using t As New TaskRun("Q3_21")
+            Dim ws = t.Sheets("物件")(0)
+            For Each pair In "A3=№;B4=中央線;C5=阿佐ヶ谷;D6=6;E7=中古マンション;F8=26.3 ;G9=150,000;H10=270,000;I11=9;A12=48;B13=中央線;C14=荻窪;D15=4;E16=中古マンション;F17=27.8 ;G18=87,000;H19=172,000;I20=4;A21=70;B22=中央線;C23=荻窪;D24=8;E25=新築マンション;F26=26.5 ;G27=165,000;H28=330,000;I29=0;A30=54;B31=中央線;C32=吉祥寺;D33=15;E34=中古マンション;F35=29.0 ;G36=90,000;H37=178,000;I38=5;A39=72;B40=中央線;C41=吉祥寺;D42=5;E43=新築マンション;F44=29.0 ;G45=104,000;H46=194,000;I47=7;A48=46;B49=中央線;C50=高円寺;D51=6;E52=中古マンション;F53=25.1 ;G54=115,000;H55=190,000;I56=0;A57=51;B58=中央線;C59=中野;D60=3;E61=中古マンション;F62=25.2 ;G63=145,000;H64=290,000;I65=5;A66=34;B67=日比谷線;C68=中目黒;D69=12;E70=中古マンション;F71=20.2 ;G72=135,000;H73=210,000;I74=8;A75=44;B76=日比谷線;C77=広尾;D78=10;E79=中古マンション;F80=23.2 ;G81=125,000;H82=290,000;I83=2;A84=81;B85=千代田線;C86=明治神宮前;D87=4;E88=中古マンション;F89=19.2 ;G90=95,000;H91=336,000;I92=0;A93=45;B94=山手線;C95=代々木;D96=5;E97=中古マンション;F98=24.2 ;G99=110,000;H100=190,000;I101=9;A102=1;B103=千代田線;C104=代々木公園;D105=7".Split(";"c)
+                ws.Range(pair.Split("="c)(0)).Value = pair.Split("="c)(1)
+            Next
+            Dim ps = ws.PageSetup
+            ps.OddAndEvenPagesHeaderFooter = True
+            ps.LeftFooter = "&P"
+            ps.EvenPage.RightFooter.Text = "&P"
+            Assert.Equal({True, True}, t.Grade())
+            ps.EvenPage.LeftFooter.Text = "&P"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_22()
+        Using t As New TaskRun("Q3_22")
+            Dim ws = t.Sheets("2010年度", "2011年度")
+            ws(0).Range("G4:G11").SparklineGroups.Add(Excel.XlSparkType.xlSparkLine, "B4:E11").Points.Markers.Visible = True
+            For Each sheet In ws
+                sheet.Range("B4:F11").NumberFormat = "#,##0_ "
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            ws(1).Range("B12").NumberFormat = "#,##0_ "
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_23()
+        Using t As New TaskRun("Q3_23")
+            Dim ws = t.Sheets("成績")(0)
+            ws.Range("A18,A21:A22").Interior.Color = 14936812
+            TaskRun.Fill(ws, "A21", "平均", "A22", "最低", "B21", "=AVERAGE(B4:B6,B8:B10,B12:B14,B16:B18)", "B22", "=MIN(F16:F18,F4:F6,F8:F10,F12:F14)")
+            Assert.Equal({True, True, True}, t.Grade())
+            ws.Range("B21").Formula = "=AVERAGE(B4:B18)"
+            Assert.Equal({True, False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_24()
+        Using t As New TaskRun("Q3_24")
+            Dim ws = t.Sheets("10月", "11月")
+            For Each sheet In ws
+                For i = 4 To 13
+                    sheet.Range("A" & i).Value = i - 3
+                    sheet.Range("B" & i).Value = "都市" & i
+                Next
+            Next
+            TaskRun.Fill(ws(1), "A1", "海外航空券優待価格表（11月分）", "E1", "11月1日現在", "F1", "95|1$ = 95.00円")
+            Dim head = ws(1).Range("B3:C3")
+            head.HorizontalAlignment = Excel.Constants.xlCenter
+            head.Font.Color = 16777215 : head.Font.Size = 10 : head.Font.Bold = True
+            For Each pair In {New Object() {head, 7640481}, New Object() {ws(1).Range("B4:C4,B6:C6,B8:C8,B10:C10,B12:C12"), 14936812}}
+                pair(0).Interior.Color = pair(1) : pair(0).Interior.Pattern = Excel.Constants.xlSolid : pair(0).Interior.PatternColor = pair(1)
+            Next
+            ws(1).Range("B3:C13").Borders.LineStyle = Excel.XlLineStyle.xlContinuous
+            Dim widths = {35.25, 104.25, 75.75, 75.75}
+            For c = 1 To 4
+                ws(1).Columns(c).Width = widths(c - 1)
+            Next
+            ws(0).Activate()
+            t.App.ActiveWorkbook.NewWindow()
+            ws(1).Activate()
+            Dim w1 = t.App.Windows(1), w2 = t.App.Windows(2)
+            w1.Top = 0 : w1.Height = 200 : w2.Top = 201
+            Assert.Equal({True, True}, t.Grade())
+            ws(1).Range("C9").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = Excel.XlLineStyle.xlDouble
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q3_25()
+        Using t As New TaskRun("Q3_25")
+            Dim ws = t.Sheets("2010年度")(0)
+            Dim group = ws.Range("G4:G11").SparklineGroups.Add(Excel.XlSparkType.xlSparkLine, "B4:E11")
+            group.SeriesColor.Color = 6250335
+            group.Points.Markers.Color.Color = 7798999
+            group.Points.Markers.Visible = True
+            ws.PageSetup.HeaderMargin = 31.185
+            ws.PageSetup.FooterMargin = 36.855
+            Assert.Equal({True, True}, t.Grade())
+            group.LineWeight = 1.5
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
 End Class
