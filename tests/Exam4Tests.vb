@@ -69,4 +69,120 @@ Public Class Exam4Tests
             Assert.Equal({True, True, False}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q4_07()
+        Using t As New TaskRun("Q4_07")
+            Dim ws = t.Sheets("1-A", "1-B", "1-C", "1-A (2)")
+            For Each sheet In {ws(0), ws(3)}
+                sheet.Range("A1").Value = "部品表"
+                sheet.Range("A1:C1").Font.Bold = True
+            Next
+            ws(1).Tab.ColorIndex = 33
+            Assert.Equal({True, True}, t.Grade())
+            ws(3).Range("B4").Interior.Color = 255
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_08()
+        Using t As New TaskRun("Q4_08")
+            Dim ws = t.Sheets("成分表", "チェック表")(0)
+            ws.Range("A12").Value = "※チェック表を参照する"
+            ws.Range("A12").Hyperlinks.Add(ws.Range("A12"), "", "チェック表!A1", "チェック表を表示")
+            ws.Range("H7").Value = "DHA"
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("H7").AddComment("田中:ドコサヘキサエン酸")
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_09()
+        Using t As New TaskRun("Q4_09")
+            Dim ws = t.Sheets("東日本", "西日本")
+            Dim cells = "伝票№;2011/4/1;東京;金田良子;デジタルカメラ活用;1,000;60;25,000;122;2011/4/2;埼玉;山崎健一;はじめてでもわかるJava入門;2,800;15;27,000;112;2011/4/14;埼玉;牧野聡子;事例で学ぶ個人情報保護;2,000;20;54,000;123;2011/4/24;新潟;近藤次郎;はじめてでもわかるJava入門;2,800;10;2,149,000".Split(";"c)
+            For i = 0 To cells.Length - 1
+                ws(0).Cells(i + 3, i Mod 8 + 1).Value = cells(i)
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            t.Sheets("東日本", "西日本", "全国")
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_10()
+        Using t As New TaskRun("Q4_10")
+            Dim ws = t.Sheets("講座")(0)
+            ws.Range("C4:C31,D4,D12:D15,D20:D23").WrapText = True
+            ws.Range("C4:E31").VerticalAlignment = Excel.XlVAlign.xlVAlignTop
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("F10").VerticalAlignment = Excel.XlVAlign.xlVAlignTop
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_11()
+        Using t As New TaskRun("Q4_11")
+            Dim ws = t.Sheets("Sheet1")(0)
+            For Each a In {"F1:G1", "F2:G2"}
+                ws.Range(a).Merge()
+                ws.Range(a).HorizontalAlignment = Excel.XlHAlign.xlHAlignCenter
+            Next
+            t.App.ActiveWorkbook.Names.Add("基本給", "=Sheet1!$E$5:$E$15")
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("F2:H2").Merge()
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_12()
+        Using t As New TaskRun("Q4_12")
+            Dim ws = t.Sheets("講座一覧", "開始日一覧")
+            ws(0).Range("B4").Interior.Color = 255
+            For Each r In {ws(0).Range("B4"), ws(1).Range("B4:B38")}
+                r.Validation.Add(3, 1, 1, "=講座")
+            Next
+            For i = 4 To 38 Step 2
+                ws(1).Range("B" & i).Interior.Color = 14610923
+            Next
+            Dim names = t.App.ActiveWorkbook.Names
+            names.Add("講座詳細", "=講座一覧!$B$4:$H$38")
+            Assert.Equal({True, True}, t.Grade())
+            ws(1).Range("B39").Validation.Add(3, 1, 1, "=講座")
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_13()
+        Dim chart = "<c:valAx><c:axPos val=""b""/><c:title><c:tx><c:rich><a:p><a:r><a:t>身長</a:t></a:r></a:p></c:rich></c:tx></c:title></c:valAx>"
+        Using t As New TaskRun("Q4_13", New Dictionary(Of String, String) From {{"xl/charts/chart1.xml", TaskRun.Part(chart)}})
+            Dim c = t.Sheets("身体測定")(0).Shapes.AddChart(Excel.XlChartType.xlXYScatter).Chart
+            c.ChartStyle = 38
+            Assert.Equal({True, True}, t.Grade())
+            c.ChartStyle = 2
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_14()
+        Using t As New TaskRun("Q4_14")
+            Dim ws = t.Sheets("ホテル")(0)
+            ws.ListObjects.Add(1, ws.Range("A3:F40"))
+            ws.Range("A3:F40").AutoFilter(4, "=パリ")
+            ws.Range("A3:F40").AutoFilter(5, "=★★★★", 2, "=★★★★★")
+            t.App.DisplayFullScreen = True
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("A3:F40").AutoFilter(4, "=ローマ")
+            Assert.Equal({True, False}, t.Grade())
+            t.Quest.Close()
+            Assert.False(t.App.DisplayFullScreen)
+        End Using
+    End Sub
 End Class
