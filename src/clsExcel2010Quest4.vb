@@ -454,9 +454,9 @@ Public Class Q4_20 : Inherits clsExcelQuest
                     ' loop.
                     r.AddResult(CStr(.Range("B18:F18").NumberFormat) = formatText)
 
-                    r.AddResult(CStr(.Range("B7").NumberFormat) <> formatText)
+                    r.AddResult(CStr(.Range("B17").NumberFormat) <> formatText)
                     r.AddResult(CStr(.Range("F19").NumberFormat) <> formatText)
-                    r.AddResult(CStr(.Range("A8").NumberFormat) <> formatText)
+                    r.AddResult(CStr(.Range("A18").NumberFormat) <> formatText)
                     r.AddResult(CStr(.Range("G18").NumberFormat) <> formatText)
 
                     If r.IsRight Then

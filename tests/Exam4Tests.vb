@@ -185,4 +185,91 @@ Public Class Exam4Tests
             Assert.False(t.App.DisplayFullScreen)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q4_15()
+        Using t As New TaskRun("Q4_15")
+            Dim ws = t.Sheets("昇給")(0)
+            TaskRun.Fill(ws, "B17", "0.048", "C17", "0.038", "D17", "0.028", "E17", "0.018", "F17", "0.008", "A17", "昇給率", "B16", "A")
+            ws.PageSetup.Orientation = Excel.XlPageOrientation.xlLandscape
+            ws.PageSetup.PrintGridlines = True
+            ws.PageSetup.PrintHeadings = True
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("D17").Text = "2.8%"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_16()
+        Using t As New TaskRun("Q4_16")
+            Dim ws = t.Sheets("成分表", "チェック表", "一覧")
+            ws(0).Range("H7").AddComment("田中:" & vbLf & "ドコサヘキサエン酸")
+            Assert.Equal({True, True}, t.Grade())
+            ws(0).Range("I7").AddComment("田中:DHA")
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_17()
+        Using t As New TaskRun("Q4_17")
+            Dim group = t.Sheets("気温")(0).Range("N4:N14").SparklineGroups.Add(Excel.XlSparkType.xlSparkLine, "B4:M14")
+            group.Axes.Vertical.MinScaleType = Excel.XlSparkScale.xlSparkScaleGroup
+            group.Points.Markers.Visible = True
+            Assert.Equal({True, True, True}, t.Grade())
+            group.SourceData = "B4:M15"
+            Assert.Equal({False, False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_18()
+        Using t As New TaskRun("Q4_18")
+            Dim ws = t.Sheets("成績")(0)
+            For c = 4 To 8
+                ws.Cells(4, c).Formula = "=MAX(" & clsExcelQuest.GetRangeString(c, 7, False, True) & ":" & clsExcelQuest.GetRangeString(c, 36, False, True) & ")"
+            Next
+            Dim fc As Excel.FormatCondition = ws.Range("A7:H36").FormatConditions.Add(Excel.XlFormatConditionType.xlExpression, Nothing, "=$H7>=30")
+            fc.Interior.Color = 0
+            fc.Font.Bold = True
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("D4").Formula = "=MAX(D7:D36)"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_19()
+        Using t As New TaskRun("Q4_19")
+            Dim ws = t.Sheets("申込状況", "開始日一覧", "講座一覧")
+            Dim link = t.App.ActiveWorkbook.Styles.Add("ハイパーリンク")
+            link.Font.Name = "HG丸ｺﾞｼｯｸM-PRO"
+            link.Font.Size = 10
+            ws(0).PageSetup.PrintTitleColumns = "$A:$A"
+            For r = 4 To 38
+                For Each c In {"B", "C"}
+                    ws(1).Range(c & r).Formula = "=講座一覧!" & c & r
+                Next
+                If r Mod 2 = 0 Then ws(2).Range("B" & r & ":C" & r).Interior.Color = 14610923
+            Next
+            ws(1).Range("B3").Value = "講座番号"
+            Assert.Equal({True, True, True}, t.Grade())
+            ws(1).Range("C39").Formula = "=講座一覧!C39"
+            Assert.Equal({True, True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_20()
+        Using t As New TaskRun("Q4_20")
+            Dim ws = t.Sheets("来場者")(0)
+            ws.Range("D3:D13").NumberFormatLocal = "ggge""年""m""月""d""日"""
+            ws.Range("B18:F18").NumberFormat = "0""人"""
+            t.App.ActiveWorkbook.CustomDocumentProperties.Add("最終確認者", False, 4, "山田花子")
+            Assert.Equal({True, True, True}, t.Grade())
+            ws.Range("B17").NumberFormat = "0""人"""
+            Assert.Equal({True, False, True}, t.Grade())
+        End Using
+    End Sub
 End Class
