@@ -252,7 +252,7 @@ Public Class Q4_23
             ' a contains-text rule whose stored formula searches F5.
             For Each condition As Excel.FormatCondition In ThisSheet.Range("F5:F34").FormatConditions
                 Select Case condition.Formula1
-                    Case Chr(34) & "ツイン" & Chr(34)
+                    Case "=" & Chr(34) & "ツイン" & Chr(34)
                         _Result.AddResult(condition.Type = 1)   'セル数値
                         _Result.AddResult(condition.Operator = 3)   '次の値と等しい
                         ' Interior.Color is BGR: &HC0FF& is red 255, green 192, blue 0.
@@ -260,7 +260,7 @@ Public Class Q4_23
                         _Result.AddResult(condition.Interior.TintAndShade = 0)
                         _Result.AddResult(condition.StopIfTrue = False)
                         IsTwin(0) = True
-                    Case Chr(34) & "シングル" & Chr(34)
+                    Case "=" & Chr(34) & "シングル" & Chr(34)
                         _Result.AddResult(condition.Type = 1)   'セル数値
                         _Result.AddResult(condition.Operator = 3)   '次の値と等しい
                         ' &H50B4F8 is red 248, green 180, blue 80.

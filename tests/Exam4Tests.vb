@@ -272,4 +272,106 @@ Public Class Exam4Tests
             Assert.Equal({True, False, True}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q4_06()
+        Using t As New TaskRun("Q4_06")
+            Dim ws = t.Sheets("東日本", "西日本")
+            ws(1).Columns("D").Hidden = True
+            Dim west = "数量;50;40;28;42;21;60;26;20;20;20;35;40;50;80;42;15;30;30;75;45;35;20;80;55;30;40;30;50;35;60;1,204".Split(";"c)
+            For i = 0 To west.Length - 1
+                ws(1).Range("G" & (i + 3)).Value = west(i)
+            Next
+            For i = 4 To 34
+                ws(0).Range("H" & i).Formula = "=E" & i & "*F" & i
+                ws(1).Range("H" & i).Formula = "=E" & i & "*F" & i
+                ws(1).Range("H" & i).NumberFormat = "#,##0"
+            Next
+            t.App.ActiveWorkbook.BuiltinDocumentProperties("Author").Value = "サンプル出版"
+            Assert.Equal({True, True}, t.Grade())
+            ws(0).Range("A1").AddComment("田中:確認")
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_21()
+        Using t As New TaskRun("Q4_21")
+            Dim ws = t.Sheets("19歳以上", "表彰")
+            For c = 4 To 8
+                Dim col = clsExcelQuest.GetRangeString(c, 7) & ":" & clsExcelQuest.GetRangeString(c, 36)
+                ws(0).Cells(4, c).Formula = "=AVERAGEIFS(" & col & ",$C$7:$C$36,$C$4)"
+            Next
+            TaskRun.Fill(ws(1), "I4", "=IF(AND(C4<17,H4>=30),""特別表彰"",""対象外"")", "I3", "ジュニア表彰", "H4", "=SUM(D4:G4)")
+            Assert.Equal({True, True}, t.Grade())
+            ws(1).Range("J4").Formula = "=I4"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_22()
+        Using t As New TaskRun("Q4_22")
+            Dim art = t.Sheets("健康")(0).Shapes.AddSmartArt(New Microsoft.Office.Core.SmartArtLayout With {.Name = "ターゲット"}).SmartArt
+            For Each label In {"規則正しい生活", "バランスのよい食事", "適度な運動", "十分な睡眠"}
+                art.Nodes.Add().TextFrame2.TextRange.Text = label
+            Next
+            art.QuickStyle.Name = "パウダー"
+            art.Color.Name = "グラデーション - アクセント 4"
+            Assert.Equal({True, True}, t.Grade())
+            art.Nodes(3).TextFrame2.TextRange.Text = "運動"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_23()
+        Using t As New TaskRun("Q4_23")
+            Dim ws = t.Sheets("予約")(0)
+            Dim rules = ws.Range("F5:F34").FormatConditions
+            CType(rules.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlEqual, "=""ツイン"""), Excel.FormatCondition).Interior.Color = &HC0FF&
+            Dim singleRoom As Excel.FormatCondition = rules.Add(Excel.XlFormatConditionType.xlTextString, Nothing, "=NOT(ISERROR(SEARCH(""シングル"",F5)))")
+            singleRoom.Interior.Color = &H50B4F8
+            Dim fc As Excel.FormatCondition = ws.Range("H5:H34").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, 8, "=12000")
+            fc.Interior.Color = &HFFFF&
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("H35").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, 8, "=12000")
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_24()
+        Using t As New TaskRun("Q4_24")
+            Dim ws = t.Sheets("案内")(0)
+            For i = 16 To 25
+                If i <= 18 OrElse i >= 22 Then
+                    Dim block = ws.Range(If(i <= 18, "D" & i & ":E" & i, "B" & i & ":F" & i))
+                    block.Merge()
+                    block.HorizontalAlignment = Excel.Constants.xlLeft
+                End If
+            Next
+            ws.Rows("21:26").Hidden = True
+            ws.Rows("21").Hidden = False
+            ws.Rows("26").Hidden = False
+            Assert.Equal({True, True}, t.Grade())
+            ws.Rows("24").Hidden = False
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q4_25()
+        Using t As New TaskRun("Q4_25")
+            Dim ws = t.Sheets("試算")(0)
+            For r = 5 To 9
+                For c = 2 To 5
+                    ws.Cells(r, c).Formula = "=$A" & r & "*(1+" & clsExcelQuest.GetRangeString(c, 4, False, True) & ")"
+                Next
+            Next
+            Assert.Equal({True}, t.Grade())
+            ws.Range("E10").Formula = "=SUM(E5:E9)"
+            Assert.Equal({False}, t.Grade())
+        End Using
+    End Sub
 End Class
