@@ -1,0 +1,75 @@
+Imports Excel = Microsoft.Office.Interop.Excel
+
+''' <summary>Exam 5: each task grades right work as right and one mistake as wrong.</summary>
+Public Class Exam5Tests
+
+    <Fact>
+    Public Sub Q5_01()
+        Dim pic = "<xdr:pic><xdr:blipFill><a:blip><a:extLst><a:ext><a14:imgProps><a14:imgLayer><a14:imgEffect><a14:artisticPastelsSmooth/></a14:imgEffect></a14:imgLayer></a14:imgProps></a:ext></a:extLst></a:blip></xdr:blipFill></xdr:pic>"
+        clsOfficeQuest.SetClipSearchString("花")
+        Using t As New TaskRun("Q5_01", New Dictionary(Of String, String) From {{"xl/drawings/drawing1.xml", TaskRun.Part(pic)}})
+            Assert.Equal("", clsOfficeQuest.GetClipSearchString())
+            Dim ws = t.Sheets("案内")(0)
+            Dim g1 = ws.Range("G1")
+            ws.Shapes.AddShape(Microsoft.Office.Core.MsoAutoShapeType.msoShapeRectangle, 0, 0, 9, 9)
+            Dim clip = ws.Shapes.AddPicture("葉.wmf", False, True, g1.Left, g1.Top, g1.Width, g1.Height)
+            clsOfficeQuest.SetClipSearchString("葉")
+            Assert.Equal({True, True}, t.Grade())
+            clip.Top += 10
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+        Assert.Equal("花", clsOfficeQuest.GetClipSearchString())
+    End Sub
+
+    <Fact>
+    Public Sub Q5_02()
+        Using t As New TaskRun("Q5_02")
+            Dim ws = t.Sheets("成績")(0)
+            For c = 3 To 5
+                ws.Range("A3:F40").AutoFilter(c, 33, Excel.XlAutoFilterOperator.xlFilterDynamic)
+            Next
+            t.App.ActiveWorkbook.Styles.Add("見出し 1").Font.Color = 15773696
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("A3:F40").AutoFilter(6, ">50")
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_03()
+        Using t As New TaskRun("Q5_03")
+            Dim ws = t.Sheets("料金", "割引")
+            ws(0).Range("C7").Formula = "=$B$3+C$6+$B7"
+            ws(0).Activate()
+            t.App.ActiveWindow.GridlineColor = &H800000
+            ws(1).Activate()
+            Assert.Equal(11, t.App.StandardFontSize)
+            Assert.Equal({True, True}, t.Grade())
+            Assert.Same(ws(1), t.App.ActiveWorkbook.ActiveSheet)
+            t.App.ActiveWindow.GridlineColor = &H800000
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_04()
+        Using t As New TaskRun("Q5_04")
+            Dim ws = t.Sheets("工程")(0)
+            Dim i10 = ws.Range("I10"), i16 = ws.Range("I16")
+            Dim arrow = ws.Shapes.AddShape(Microsoft.Office.Core.MsoAutoShapeType.msoShapeRectangle, i10.Left + 5, i10.Top + 1, 10, i16.Top - i10.Top + 2)
+            arrow.Name = "Straight Arrow Connector 21"
+            arrow.Line.BeginArrowheadStyle = Microsoft.Office.Core.MsoArrowheadStyle.msoArrowheadOpen
+            arrow.Line.EndArrowheadStyle = Microsoft.Office.Core.MsoArrowheadStyle.msoArrowheadOpen
+            arrow.Line.DashStyle = Microsoft.Office.Core.MsoLineDashStyle.msoLineDash
+            arrow.Line.Weight = 3
+            For Each label In {"A", "B", "C", "D", "E"}
+                Dim drop = ws.Shapes.AddShape(Microsoft.Office.Core.MsoAutoShapeType.msoShapeRectangle, 0, 0, If(label = "E", 70.5, 50), If(label = "E", 70.5, 50))
+                drop.Name = "涙形 " & label
+                drop.TextFrame2.TextRange.Text = label
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            ws.Shapes.Item("涙形 A").Width = 70.5
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+End Class
