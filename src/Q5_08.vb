@@ -30,7 +30,7 @@ Public Class Q5_08 : Inherits clsExcelQuest
             oRes.AddResult(_CompComment(objWs.Range("A28").Comment.Text(, , ), "納品希望日は、注文日から5日後以降にしてください。"))
 
             ' コメントの先頭に作成者名と「:」が表示されている
-            oRes.AddResult(BeginWith(objWs.Range("A28").Comment.Author & ":", objWs.Range("A28").Comment.Text(, , ).Trim))
+            oRes.AddResult(BeginWith(objWs.Range("A28").Comment.Text(, , ).Trim, objWs.Range("A28").Comment.Author & ":"))
 
         Catch ex As Exception
             oRes.AddResult(False)

@@ -72,4 +72,75 @@ Public Class Exam5Tests
             Assert.Equal({True, False}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q5_05()
+        Using t As New TaskRun("Q5_05")
+            Dim ws = t.Sheets("試験結果")(0)
+            ws.Range("A3:O3").Value = "見出し"
+            ws.Columns("E:G").Hidden = True
+            ws.Range("A3:O43").AutoFilter(8, ">=200")
+            Dim book = t.App.ActiveWorkbook
+            book.CustomViews.Add("データの抽出", True, True)
+            ws.Columns("E:G").Hidden = False
+            ws.AutoFilterMode = False
+            Assert.Equal({True, True, True}, t.Grade())
+            Assert.False(ws.Columns("E").Hidden)
+            book.CustomViews.Add("データの抽出", True, False)
+            Assert.Equal({True, True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_06()
+        Using t As New TaskRun("Q5_06")
+            Dim series As Excel.Series = t.Sheets("Sheet1")(0).Shapes.AddChart().Chart.SeriesCollection.NewSeries()
+            series.Formula = "=SERIES(,Sheet1!$B$4:$B$17,Sheet1!$G$4:$G$17,1)"
+            Dim labels As Excel.DataLabels = series.DataLabels
+            labels.ShowPercentage = True
+            labels.NumberFormat = "0.0%"
+            labels.NumberFormatLocal = "0.0%"
+            Assert.Equal({True, True}, t.Grade())
+            labels.ShowValue = True
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_07()
+        Using t As New TaskRun("Q5_07")
+            Dim ws = t.Sheets("成績")(0)
+            Dim icons As Excel.IconSetCondition = ws.Range("H4:H43").FormatConditions.AddIconSetCondition()
+            icons.IconSet.ID = 12
+            For i = 2 To 4
+                icons.IconCriteria(i).Value = (i - 1) * 25
+            Next
+            For i = 4 To 43
+                ws.Range("I" & i).Formula = "=IF(OR($E" & i & "<40,$F" & i & "<40),""F"","""")"
+            Next
+            TaskRun.Fill(ws, "I3", "理系評価", "H4", "=SUM(C4:G4)")
+            Assert.Equal({True, True}, t.Grade())
+            icons.IconCriteria(3).Value = 60
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_08()
+        Using t As New TaskRun("Q5_08")
+            Dim ws = t.Sheets("注文")(0)
+            Dim note = ws.Range("A28").AddComment("田中:" & vbLf & "納品希望日は、注文日から5日後以降にしてください。")
+            note.Author = "田中"
+            t.App.DisplayCommentIndicator = Excel.XlCommentDisplayMode.xlCommentAndIndicator
+            Dim items = {"電子レンジAD", "電子レンジHJ", "電子レンジZY", "オーブンレンジAR", "オーブンレンジRR"}
+            For i = 0 To 4
+                TaskRun.Fill(ws, "H" & (9 + i), items(i), "I" & (9 + i), "レンジ")
+            Next
+            Assert.Equal({True, True, True}, t.Grade())
+            note.Author = "佐藤"
+            Assert.Equal({False, True, True}, t.Grade())
+            t.Quest.Close()
+            Assert.Equal(Excel.XlCommentDisplayMode.xlCommentIndicatorOnly, t.App.DisplayCommentIndicator)
+        End Using
+    End Sub
 End Class
