@@ -20,7 +20,7 @@ Public Class Q5_13
             If shape.Fill.PictureEffects.Count >= 1 Then
                 For Each pe As Microsoft.Office.Core.PictureEffect In shape.Fill.PictureEffects
                     If pe.Type = Microsoft.Office.Core.MsoPictureEffectType.msoEffectSharpenSoften Then
-                        objResult.AddResult(shape.Fill.PictureEffects.Item(1).EffectParameters.Item("SharpenSoften").Value = 0.5)
+                        objResult.AddResult(pe.EffectParameters.Item("SharpenSoften").Value = 0.5)
                         boolCheck = True
                         Exit For
                     End If

@@ -143,4 +143,107 @@ Public Class Exam5Tests
             Assert.Equal(Excel.XlCommentDisplayMode.xlCommentIndicatorOnly, t.App.DisplayCommentIndicator)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q5_09()
+        Using t As New TaskRun("Q5_09")
+            Dim ws = t.Sheets("価格")(0)
+            For i = 4 To 22
+                ws.Range("F" & i).Formula = "=$E" & i & "+$E" & i & "*5%"
+            Next
+            ws.Range("G22").Formula = "=E22-D22"
+            Dim fc As Excel.FormatCondition = ws.Range("I4:I22").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlLess, "=$H4")
+            fc.Font.Color = 255
+            Dim texts = "型番;食器洗浄乾燥機CR;食器乾燥器;13,500;15,800;;3,900;60;56;1012;電子レンジAD;レンジ;20,500;28,000;;3,000;30;53;1040;炊飯ジャーPS".Split(";"c)
+            For i = 0 To texts.Length - 1
+                If i Mod 9 <> 5 Then ws.Cells(i + 3, i Mod 9 + 1).Value = texts(i)
+            Next
+            Assert.Equal({True, True, True}, t.Grade())
+            ws.Range("J4:J22").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlLess, "=$H4")
+            Assert.Equal({True, False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_10()
+        Using t As New TaskRun("Q5_10")
+            Dim ws = t.Sheets("成績", "メモ")
+            ws(0).Range("C1:E1").Merge()
+            ws(0).Range("F3:G3").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenterAcrossSelection
+            Dim above As Excel.AboveAverage = ws(0).Range("C4:C43").FormatConditions.AddAboveAverage()
+            above.Interior.Color = 13551615
+            above.Font.Color = 393372
+            ws(1).Activate()
+            Assert.Equal({True, True, True}, t.Grade())
+            Assert.Same(ws(1), t.App.ActiveWorkbook.ActiveSheet)
+            ws(0).Range("H3").HorizontalAlignment = Excel.XlHAlign.xlHAlignCenterAcrossSelection
+            Assert.Equal({True, False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_11()
+        Using t As New TaskRun("Q5_11")
+            Dim mine = t.Sheets("1～3月号")(0)
+            mine.Range("F3").Value = "1月号"
+            Dim year = t.App.Workbooks.Open(IO.Path.Combine(t.Quest.StudyWorkFolderPath, "年間.xlsx"))
+            TaskRun.Fill(t.Sheets("集計", "1～3月号")(0), "F3", "7～9月号")
+            TaskRun.Fill(year.Sheets(2), "F3", "1月号")
+            Dim w1 = t.App.Windows(1), w2 = t.App.Windows(2)
+            w1.Top = 0 : w1.Height = 200 : w2.Top = 201
+            Assert.Equal({True, True}, t.Grade())
+            w2.Left = 30
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_12()
+        Using t As New TaskRun("Q5_12")
+            Dim ws = t.Sheets("Sheet1")(0)
+            TaskRun.Fill(ws, "H21", "=SUMIFS(H5:H16,B5:B16,""家具"")", "G21", "家具合計")
+            Dim names = t.App.ActiveWorkbook.Names
+            names.Add("営業リスト", "=Sheet1!$A$22:$B$26")
+            Dim hidden = names.Add("_xlfn.SUMIFS", "=#NAME?")
+            hidden.MacroType = Excel.XlXLMMacroType.xlFunction
+            Assert.Equal({True, True}, t.Grade())
+            hidden.MacroType = CType(3, Excel.XlXLMMacroType)
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_13()
+        Using t As New TaskRun("Q5_13")
+            Dim effects = t.Sheets("商品")(0).Shapes.AddPicture("a.jpg", False, True, 0, 0, 90, 90).Fill.PictureEffects
+            effects.Insert(Microsoft.Office.Core.MsoPictureEffectType.msoEffectBrightnessContrast)
+            Dim sharpen = effects.Insert(Microsoft.Office.Core.MsoPictureEffectType.msoEffectSharpenSoften).EffectParameters.Item("SharpenSoften")
+            sharpen.Value = 0.5
+            Dim link = t.App.ActiveWorkbook.Styles.Add("ハイパーリンク")
+            link.Font.Underline = Excel.Constants.xlNone
+            link.Font.Color = 15773696
+            Assert.Equal({True, True}, t.Grade())
+            sharpen.Value = 0.25
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_14()
+        Using t As New TaskRun("Q5_14")
+            Dim ws = t.Sheets("料金")(0)
+            Dim styles = t.App.ActiveWorkbook.Styles
+            styles.Add("アクセント 1")
+            styles.Add("20% - アクセント 1")
+            ws.Range("A8:E8").Style = "アクセント 1"
+            ws.Range("A9:E11").Style = "20% - アクセント 1"
+            Dim table = "レンタルスペース;朝（9：00～12：00）;昼（13：00～17：00）;夜（18：00～21：00）;時間延長料金（30分あたり）;大広間;3800|¥3,800;5300|¥5,300;4300|¥4,300;750|¥750;中広間;3100|¥3,100;4300|¥4,300;3500|¥3,500;600|¥600;小広間;2400|¥2,400;3300|¥3,300;2700|¥2,700;500|¥500".Split(";"c)
+            For i = 0 To table.Length - 1
+                TaskRun.Fill(ws, clsExcelQuest.GetRangeString(i Mod 5 + 1, i \ 5 + 8), table(i))
+            Next
+            Assert.Equal({True, True}, t.Grade())
+            ws.Range("A12").Style = "アクセント 1"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
 End Class
