@@ -246,4 +246,87 @@ Public Class Exam5Tests
             Assert.Equal({False, True}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q5_15()
+        Using t As New TaskRun("Q5_15")
+            Dim ws = t.Sheets("売上")(0)
+            t.App.ActiveWindow.View = Excel.XlWindowView.xlPageBreakPreview
+            ws.VPageBreaks.Add(ws.Range("F1"))
+            Assert.Equal({True, True}, t.Grade())
+            ws.PageSetup.PrintArea = "$A$1:$J$40"
+            Assert.Equal({False, True}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_16()
+        Using t As New TaskRun("Q5_16")
+            Dim group = t.Sheets("売上")(0).Range("J4:J17").SparklineGroups.Add(Excel.XlSparkType.xlSparkColumnStacked100, "C4:H17")
+            Assert.Equal({True}, t.Grade())
+            group.Type = Excel.XlSparkType.xlSparkColumn
+            Assert.Equal({False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_17()
+        Using t As New TaskRun("Q5_17")
+            Dim ws = t.Sheets("会員", "集計")
+            Dim win = t.App.ActiveWindow
+            win.SplitRow = 13
+            win.Panes(1).VisibleRange = ws(0).Range("A1:J13")
+            win.Panes(2).ScrollRow = 24
+            ws(1).Activate()
+            t.App.DisplayFullScreen = True
+            Assert.Equal({True, True}, t.Grade())
+            ws(0).Activate()
+            win.FreezePanes = True
+            Assert.Equal({False, True}, t.Grade())
+            t.Quest.Close()
+            Assert.False(t.App.DisplayFullScreen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_18()
+        Using t As New TaskRun("Q5_18")
+            Dim txt = IO.Path.Combine(t.Quest.StudyCurrentFolderPath, "年間売上.txt")
+            Dim ws = t.Sheets("集計", "年間")(1)
+            ws.Range("D3").Value = "1～3月号"
+            ws.Range("D3").Hyperlinks.Add(ws.Range("D3"), "", "'1～3月号'!A1", "クリックでシート切り替え")
+            ws.Range("E3").Hyperlinks.Add(ws.Range("E3"), "", "'4～6月号'!A1")
+            IO.File.WriteAllBytes(txt, New Byte(2749) {})
+            Assert.Equal({True, True}, t.Grade())
+            IO.File.WriteAllBytes(txt, New Byte(2800) {})
+            Assert.Equal({True, False}, t.Grade())
+            IO.File.Delete(txt)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_19()
+        Using t As New TaskRun("Q5_19")
+            Dim chart = t.Sheets("個人分析")(0).Shapes.AddChart(Excel.XlChartType.xlRadarMarkers).Chart
+            For r = 4 To 5
+                chart.SeriesCollection.NewSeries().Formula = "=SERIES(個人分析!$B$" & r & ",個人分析!$C$3:$G$3,個人分析!$C$" & r & ":$G$" & r & "," & (r - 3) & ")"
+            Next
+            chart.Legend.Position = Excel.XlLegendPosition.xlLegendPositionTop
+            Assert.Equal({True, True}, t.Grade())
+            chart.Legend.IncludeInLayout = False
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_20()
+        Using t As New TaskRun("Q5_20")
+            Dim ws = t.Sheets("前期", "後期", "年間")
+            TaskRun.Fill(ws(0), "E11", "=E$10/$H$10", "E10", "=SUM(E5:E9)")
+            TaskRun.Fill(ws(2), "C5", "=SUM(前期:後期!C5)", "C4", "山田", "B5", "テント")
+            Assert.Equal({True, True}, t.Grade())
+            ws(2).Range("C5").Formula = "=SUM(前期:後期!C6)"
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
 End Class
