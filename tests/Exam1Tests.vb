@@ -4,6 +4,15 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Public Class Exam1Tests
 
     <Fact>
+    Public Sub Q0_00()
+        Using run As New TaskRun("Q0_00")
+            ' AfterOpen's blank workbook is the only one; Mark2 and Mark3 throw unless Mark1 ran first.
+            Assert.Equal(1, run.App.Workbooks.Count)
+            Assert.Equal(3, run.Grade().Length)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Q1_01()
         Using t As New TaskRun("Q1_01")
             Dim ws = t.Sheets("年間", "4Q")

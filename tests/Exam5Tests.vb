@@ -329,4 +329,92 @@ Public Class Exam5Tests
             Assert.Equal({True, False}, t.Grade())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Q5_21()
+        Using t As New TaskRun("Q5_21")
+            Dim ws = t.Sheets("年間", "1～3月号", "4～6月号", "7～9月号", "10～12月号")
+            Dim titles = "満腹・食べ歩き;パリの料理人;Fashion Travel;フィッシング&アウトドア;家さがし　House Report;コーディネイト・プロ;競馬情報　Horse Review;簡単クッキング・エプロン;少女コミック　るんるん;インテリア読本;クロスパズル XYZ;Mode Floral;少年コミック　ジャガード;La・ラ・La・ラ".Split(";"c)
+            For i = 0 To 13
+                For Each sheet In {ws(0), ws(1)}
+                    TaskRun.Fill(sheet, "A" & (4 + i), CStr(i + 1), "B" & (4 + i), titles(i))
+                Next
+                ws(0).Range("G" & (4 + i)).Formula = "='10～12月号'!J" & (4 + i)
+            Next
+            ws(1).Range("A4:C17").Interior.Color = 14610923
+            ws(0).Range("G3").Value = "10～12月号"
+            For i = 1 To 4
+                ws(i).Visible = Excel.XlSheetVisibility.xlSheetHidden
+            Next
+            Assert.Equal({True, True, True}, t.Grade())
+            ws(2).Visible = Excel.XlSheetVisibility.xlSheetVeryHidden
+            Assert.Equal({True, True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_22()
+        Using t As New TaskRun("Q5_22")
+            Dim ps = t.Sheets("案内")(0).PageSetup
+            ps.TopMargin = 28.345 : ps.BottomMargin = 28.345 : ps.LeftMargin = 28.345 : ps.RightMargin = 28.345
+            ps.PaperSize = Excel.XlPaperSize.xlPaperB5
+            ps.Orientation = Excel.XlPageOrientation.xlLandscape
+            ps.Zoom = False
+            Assert.Equal({True, True}, t.Grade())
+            ps.FitToPagesTall = 2
+            Assert.Equal({True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_23()
+        Dim part = "<xdr:pic><xdr:blipFill><a:blip><a:duotone><a:prstClr val=""black""/><a:schemeClr val=""tx2""><a:tint val=""45000""/><a:satMod val=""400000""/></a:schemeClr></a:duotone></a:blip></xdr:blipFill>" &
+            "<xdr:spPr><a:scene3d><a:camera prst=""orthographicFront""/><a:lightRig rig=""threePt"" dir=""t""/></a:scene3d><a:sp3d><a:bevelT w=""152400"" h=""50800"" prst=""softRound""/></a:sp3d></xdr:spPr></xdr:pic>"
+        Using t As New TaskRun("Q5_23", New Dictionary(Of String, String) From {{"xl/drawings/drawing1.xml", TaskRun.Part(part)}})
+            Dim ws = t.Sheets("在庫")(0)
+            Dim texts = "商品コード;テント・ユーティリィティ;10;テント;48,000;70;32;3;1008;マルチテント;10;寝袋;24,000;30;43;7;3005;合繊毛布;30;毛布;10,000;100;66;30;4003;携帯用テーブル(2人用);40;ファーニチャ;26,000;70".Split(";"c)
+            For x = 0 To texts.Length - 1
+                ws.Cells(x + 3, x Mod 8 + 1).Value = texts(x)
+            Next
+            ws.Range("B33").Formula = "=COUNTA(B4:B32)"
+            Assert.Equal({True, True, True}, t.Grade())
+            ws.Range("B33").Formula = "=COUNT(B4:B32)"
+            Assert.Equal({True, True, False}, t.Grade())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_24()
+        Const key = "Software\Microsoft\Office\14.0\Common\FixedFormat"
+        Using t As New TaskRun("Q5_24")
+            Dim pdf = IO.Path.Combine(t.Quest.StudyCurrentFolderPath, "前年同期比.pdf")
+            Dim group = t.Sheets("売上")(0).Range("J4:J17").SparklineGroups.Add(Excel.XlSparkType.xlSparkColumn, "C4:H17")
+            group.SeriesColor.Color = 6438948
+            group.Points.Negative.Color.Color = 13020235
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey(key).SetValue("ViewFixedFormat", 0)
+            IO.File.WriteAllBytes(pdf, New Byte(57000) {})
+            Assert.Equal({True, True}, t.Grade())
+            IO.File.WriteAllBytes(pdf, New Byte(62000) {})
+            Assert.Equal({True, False}, t.Grade())
+            IO.File.Delete(pdf)
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKey(key)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Q5_25()
+        Using t As New TaskRun("Q5_25")
+            Dim ws = t.Sheets("料金")(0)
+            Dim hours = {"1", "1.5", "2", "2.5", "3", "3.5", "4", "4.5", "5"}
+            For x = 0 To 8
+                ws.Cells(3, 2 + x).Value = hours(x)
+            Next
+            Dim head = ws.Range("B3:J3")
+            head.Interior.Color = 13020235 : head.Font.Color = 16777215 : head.Font.Bold = True
+            TaskRun.Fill(ws, "B4", "1800|¥1,800", "A3", "所要時間（時間）")
+            Assert.Equal({True}, t.Grade())
+            ws.Range("J3").Font.Bold = False
+            Assert.Equal({False}, t.Grade())
+        End Using
+    End Sub
 End Class

@@ -18,12 +18,4 @@ Public Class StartTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub TrialTaskMarksInOrderOnOneInstance()
-        Using run As New TaskRun("Q0_00")
-            Assert.Equal(1, run.App.Workbooks.Count)
-            Assert.Equal(3, run.Grade().Length)
-        End Using
-    End Sub
-
 End Class
