@@ -1,5 +1,8 @@
 Imports Excel = Microsoft.Office.Interop.Excel
 
+' The tasks share the practice files, the learner's folder and the registry: run one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs one task as the main window does: the record from the task list, the office window
 ''' from clsMos.GetOfficeType(), Open, Mark and Close. The test then acts as the learner on App.
