@@ -362,6 +362,8 @@ Public Class Exam2Tests
     Public Sub Q2_25()
         Using t As New TaskRun("Q2_25")
             Dim ws = t.Sheets("売上管理")(0)
+            ' Without the four names neither mark records a check, and an empty result is wrong.
+            Assert.Equal({False, False}, t.Grade())
             Dim names = t.App.ActiveWorkbook.Names
             names.Add("担当者名", "=売上管理!$C$4:$C$34")
             names.Add("平成22年売上", "=売上管理!$E$4:$E$34")
