@@ -154,15 +154,20 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        ''' <summary>Per cell: what was stored under key, else the value as text ("" when empty).</summary>
+        Private Function StoredOrValue(key As String) As Object
+            Return Agg(Function(r, c)
+                           Dim b = Sheet.CellBag(r, c, False)
+                           Dim stored = b.GetP(key, Nothing)
+                           If stored IsNot Nothing Then Return stored
+                           Dim v = b.GetP("Value", Nothing)
+                           Return If(v Is Nothing, "", CStr(v))
+                       End Function)
+        End Function
+
         Public Property Formula As Object
             Get
-                Return Agg(Function(r, c)
-                               Dim b = Sheet.CellBag(r, c, False)
-                               Dim f = b.GetP("Formula", Nothing)
-                               If f IsNot Nothing Then Return f
-                               Dim v = b.GetP("Value", Nothing)
-                               Return If(v Is Nothing, "", CStr(v))
-                           End Function)
+                Return StoredOrValue("Formula")
             End Get
             Set(v As Object)
                 If CStr(v).StartsWith("=") Then
@@ -176,13 +181,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>What Excel displays: the text set with the value, else the value as text.</summary>
         Public Property Text As Object
             Get
-                Return Agg(Function(r, c)
-                               Dim b = Sheet.CellBag(r, c, False)
-                               Dim t = b.GetP("Text", Nothing)
-                               If t IsNot Nothing Then Return t
-                               Dim v = b.GetP("Value", Nothing)
-                               Return If(v Is Nothing, "", CStr(v))
-                           End Function)
+                Return StoredOrValue("Text")
             End Get
             Set(v As Object)
                 SetP("Text", v)
