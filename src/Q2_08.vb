@@ -45,7 +45,7 @@ Public Class Q2_08
 
             For Each formatText In dataFormats
                 Dim matchResult As New clsResult
-                matchResult.AddResult(CStr(sheetValue.Range("C2：C27").NumberFormat) = formatText)
+                matchResult.AddResult(CStr(sheetValue.Range("C2:C27").NumberFormat) = formatText)
                 If matchResult.IsRight Then
                     isMatch = True
                     Exit For

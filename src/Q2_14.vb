@@ -49,7 +49,7 @@ Public Class Q2_14
             Dim isPictureExists = False
             For Each pic As Excel.Graphic In pictures
                 ' Only footer slots that hold a picture file are graded.
-                If Not IsNothing(pic.Filename) Then
+                If Not String.IsNullOrEmpty(pic.Filename) Then
                     result.AddResult(pic.ColorType = Office.Core.MsoPictureColorType.msoPictureGrayscale)
                     ' Brightness and contrast are 0–1 fractions. Scaling by 100 and rounding with
                     ' CInt tolerates float noise, so 0.6000001 becomes 60.

@@ -51,7 +51,7 @@ Public Class Q3_22 : Inherits clsExcelQuest
                 With myWorksheet2010
                     ' NumberFormat on a multi-cell range returns a single value only when every
                     ' cell shares it, so a partly formatted block fails the comparison.
-                    myResult2.AddResult(.Range("B4：F11").NumberFormat = myFormat)
+                    myResult2.AddResult(.Range("B4:F11").NumberFormat = myFormat)
                     ' Cells just above, below, left and right of the block must keep a different
                     ' format, so formatting whole rows or columns does not pass.
                     myResult2.AddResult(.Range("B3").NumberFormat <> myFormat)
@@ -61,7 +61,7 @@ Public Class Q3_22 : Inherits clsExcelQuest
                 End With
                 
                 With myWorksheet2011
-                    myResult2.AddResult(.Range("B4：F11").NumberFormat = myFormat)
+                    myResult2.AddResult(.Range("B4:F11").NumberFormat = myFormat)
                     myResult2.AddResult(.Range("B3").NumberFormat <> myFormat)
                     myResult2.AddResult(.Range("B12").NumberFormat <> myFormat)
                     myResult2.AddResult(.Range("A4").NumberFormat <> myFormat)

@@ -8,7 +8,7 @@ Public Class Q3_17
         Try
             Dim sh As Excel._Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
             ' B4:B59 must carry the text format with its literal suffix.
-            ret.AddResult(CStr(sh.Range("B4：B59").NumberFormat) = "@""線""")
+            ret.AddResult(CStr(sh.Range("B4:B59").NumberFormat) = "@""線""")
             ' The cells just outside B4:B59 on each side must not carry it, so the format was
             ' applied to that range only.
             ret.AddResult(Not CStr(sh.Range("B3").NumberFormat) = "@""線""")

@@ -31,11 +31,12 @@ Public Class Q4_01
                 End If
             Next
             myResult.AddResult(myList.Count = 0)
-            If Not myWorksheet.Equals(myActiveWorksheet) Then
-                myActiveWorksheet.Activate()
-            End If
         Catch ex As Exception
             myResult.AddResult(False)
+        Finally
+            If myActiveWorksheet IsNot Nothing AndAlso Not myWorksheet.Equals(myActiveWorksheet) Then
+                myActiveWorksheet.Activate()
+            End If
         End Try
         Return myResult.IsRight
     End Function

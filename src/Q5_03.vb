@@ -12,13 +12,13 @@ Public Class Q5_03
     Public Overrides Sub AfterOpen()
         _TmpStandardFontSize = _Excel.App.StandardFontSize
         _Excel.App.StandardFontSize = 11
-        MyBase.BeforeOpen()
+        MyBase.AfterOpen()
     End Sub
 
     Public Overrides Sub BeforeClose()
         ' Restores the size saved in AfterOpen.
         _Excel.App.StandardFontSize = _TmpStandardFontSize
-        MyBase.AfterClose()
+        MyBase.BeforeClose()
     End Sub
 
     Protected Overrides Function Mark1() As Boolean

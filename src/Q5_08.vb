@@ -11,12 +11,12 @@ Public Class Q5_08 : Inherits clsExcelQuest
         ' learner's own value is kept here and put back in BeforeClose.
         _TmpDisplayCommentIndicator = _Excel.App.DisplayCommentIndicator
         _Excel.App.DisplayCommentIndicator = Microsoft.Office.Interop.Excel.XlCommentDisplayMode.xlCommentIndicatorOnly
-        MyBase.BeforeOpen()
+        MyBase.AfterOpen()
     End Sub
 
     Public Overrides Sub BeforeClose()
         _Excel.App.DisplayCommentIndicator = _TmpDisplayCommentIndicator
-        MyBase.AfterClose()
+        MyBase.BeforeClose()
     End Sub
 
     '①

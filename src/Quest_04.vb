@@ -391,7 +391,7 @@ Public Class Q4_13
                     nodePos = node.SelectSingleNode("./c:axPos", nsmgr)
                     nodeText = node.SelectSingleNode("./c:title/c:tx/c:rich/a:p/a:r/a:t", nsmgr)
                     rstCell.AddResult(nodePos.Attributes("val").Value = "b")
-                    rstCell.AddResult(nodeText.InnerText = "身長")
+                    rstCell.AddResult(nodeText IsNot Nothing AndAlso nodeText.InnerText = "身長")
                     If rstCell.IsRight Then
                         sFlg = True
                         Exit For

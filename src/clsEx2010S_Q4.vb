@@ -316,7 +316,7 @@ Public Class Q4_23
             ' which fails through the Catch.
             condition = ThisSheet.Range("H5:H34").FormatConditions.Item(1)
             _Result.AddResult(condition.Type = 1)   'セル数値
-            _Result.AddResult(condition.Operator = 8)   'より大きい
+            _Result.AddResult(condition.Operator = 5)   'より大きい
             _Result.AddResult(condition.Formula1 = "=12000")
             _Result.AddResult(condition.Font.Color = 0)   '黒
             _Result.AddResult(condition.Font.TintAndShade = 0)

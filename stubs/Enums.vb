@@ -57,6 +57,7 @@ Namespace Microsoft.Office.Interop.Excel
         xlGreater = 5
         xlLess = 6
         xlGreaterEqual = 7
+        xlLessEqual = 8
     End Enum
 
     Public Enum XlFormatConditionType

@@ -232,7 +232,7 @@ Namespace Microsoft.Office.Interop.Excel
 
     ''' <summary>Stand-in for Excel's Graphic.</summary>
     Public Class Graphic
-        Public Property Filename As String
+        Public Property Filename As String = ""
         Public Property ColorType As Microsoft.Office.Core.MsoPictureColorType = CType(1, Microsoft.Office.Core.MsoPictureColorType)
         Public Property Brightness As Single = 0.5
         Public Property Contrast As Single = 0.5

@@ -51,19 +51,9 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Const MaxRow As Integer = 1048576
         Friend Const MaxCol As Integer = 16384
 
-        ''' <summary>Full-width characters read as their half-width forms, as Japanese Excel reads them.</summary>
-        Friend Function Narrow(s As String) As String
-            Dim sb As New System.Text.StringBuilder
-            For Each ch As Char In s
-                If AscW(ch) >= &HFF01 AndAlso AscW(ch) <= &HFF5E Then ch = ChrW(AscW(ch) - &HFEE0)
-                sb.Append(ch)
-            Next
-            Return sb.ToString()
-        End Function
-
         Friend Function Parse(address As String) As List(Of Integer())
             Dim list As New List(Of Integer())
-            For Each part As String In Narrow(address).Replace("$", "").ToUpperInvariant().Split(","c)
+            For Each part As String In address.Replace("$", "").ToUpperInvariant().Split(","c)
                 Dim ends = part.Trim().Split(":"c)
                 Dim a = ParseEnd(ends(0))
                 Dim b = ParseEnd(ends(ends.Length - 1))

@@ -332,10 +332,12 @@ Public Class Exam4Tests
             CType(rules.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlEqual, "=""ツイン"""), Excel.FormatCondition).Interior.Color = &HC0FF&
             Dim singleRoom As Excel.FormatCondition = rules.Add(Excel.XlFormatConditionType.xlTextString, Nothing, "=NOT(ISERROR(SEARCH(""シングル"",F5)))")
             singleRoom.Interior.Color = &H50B4F8
-            Dim fc As Excel.FormatCondition = ws.Range("H5:H34").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, 8, "=12000")
+            Dim fc As Excel.FormatCondition = ws.Range("H5:H34").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlLessEqual, "=12000")
             fc.Interior.Color = &HFFFF&
+            Assert.Equal({True, False}, t.Grade())
+            fc.Operator = Excel.XlFormatConditionOperator.xlGreater
             Assert.Equal({True, True}, t.Grade())
-            ws.Range("H35").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, 8, "=12000")
+            ws.Range("H35").FormatConditions.Add(Excel.XlFormatConditionType.xlCellValue, Excel.XlFormatConditionOperator.xlGreater, "=12000")
             Assert.Equal({True, False}, t.Grade())
         End Using
     End Sub
