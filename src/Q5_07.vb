@@ -18,7 +18,7 @@ Public Class Q5_07 : Inherits clsExcelQuest
                 If objWs.Range("H" & i).FormatConditions.Count = 1 Then
                     Dim fcon As Excel.IconSetCondition = objWs.Range("H" & i).FormatConditions(1)
                     ' 種類がアイコンセット
-                    oRes.AddResult(fcon.Type = Excel.XlFormatConditionType.xlIconSetCondition)
+                    oRes.AddResult(fcon.Type = Excel.XlFormatConditionType.xlIconSets)
                     ' 反転する(%ReverseOrder)がオフ 
                     oRes.AddResult(fcon.ReverseOrder = False)
                     ' アイコンのみ表示がオフ 

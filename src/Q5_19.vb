@@ -50,7 +50,7 @@ Public Class Q5_19
             result.AddResult(chart1.Legend.IncludeInLayout)
             result.AddResult(chart1.Legend.Position = Excel.XlLegendPosition.xlLegendPositionTop)
 
-            result.AddResult(chart1.PlotArea.Position = Excel.XlPlotAreaPosition.xlPlotAreaPositionAutomatic)
+            result.AddResult(chart1.PlotArea.Position = Excel.XlChartElementPosition.xlChartElementPositionAutomatic)
             'プロットエリアのサイズのチェックはなし。
 
             result.AddResult(chart1.HasTitle = False)

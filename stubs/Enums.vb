@@ -34,6 +34,10 @@ Namespace Microsoft.Office.Interop.Excel
         xlCylinderBarClustered = 95
     End Enum
 
+    Public Enum XlChartElementPosition
+        xlChartElementPositionAutomatic = -4105
+    End Enum
+
     Public Enum XlColorIndex
         xlColorIndexNone = -4142
     End Enum
@@ -64,7 +68,6 @@ Namespace Microsoft.Office.Interop.Excel
         xlCellValue = 1
         xlExpression = 2
         xlIconSets = 6
-        xlIconSetCondition = 6
         xlTextString = 9
         xlAboveAverageCondition = 12
     End Enum
@@ -81,6 +84,7 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Enum XlLegendPosition
         xlLegendPositionTop = -4160
+        xlLegendPositionRight = -4152
     End Enum
 
     Public Enum XlLineStyle
@@ -98,10 +102,6 @@ Namespace Microsoft.Office.Interop.Excel
     Public Enum XlPaperSize
         xlPaperA4 = 9
         xlPaperB5 = 13
-    End Enum
-
-    Public Enum XlPlotAreaPosition
-        xlPlotAreaPositionAutomatic = -4105
     End Enum
 
     Public Enum XlReferenceStyle

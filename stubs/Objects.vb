@@ -389,12 +389,12 @@ Namespace Microsoft.Office.Interop.Excel
     ''' <summary>Stand-in for Excel's Legend.</summary>
     Public Class Legend
         Public Property IncludeInLayout As Boolean = True
-        Public Property Position As XlLegendPosition = CType(-4152, XlLegendPosition)
+        Public Property Position As XlLegendPosition = XlLegendPosition.xlLegendPositionRight
     End Class
 
     ''' <summary>Stand-in for Excel's PlotArea.</summary>
     Public Class PlotArea
-        Public Property Position As Object = -4105
+        Public Property Position As XlChartElementPosition = XlChartElementPosition.xlChartElementPositionAutomatic
     End Class
 
     ''' <summary>Stand-in for Excel's FormatCondition.</summary>
