@@ -9,7 +9,6 @@ Public Class Q0_00
 
     End Sub
 
-    ' 2.4 PS起動後
     Public Overrides Sub AfterOpen()
         MyBase.AfterOpen()
         ' Adds a blank workbook so Excel shows a workbook window.

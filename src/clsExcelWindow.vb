@@ -133,14 +133,11 @@ Public Class clsExcelWindow
 
     Protected Overrides Sub _EscapePropertiesBeforeOpen()
     End Sub
-    ' 2.3 PS起動前
-    ' 2.4 PS起動後
     Protected Overrides Sub _EscapePropertiesAfterOpen()
         If IsNothing(_Excel) Then
             Exit Sub
         End If
     End Sub
-    ' 2.6 復元
     Protected Overrides Sub _RestoreProperties()
         If IsNothing(_Excel) Then
             Exit Sub

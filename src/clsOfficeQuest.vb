@@ -84,10 +84,8 @@ Public MustInherit Class clsOfficeQuest
 
     Protected Overridable Sub _Initialise()
     End Sub
-    ' 2.3 PS起動前
     Public Overridable Sub BeforeOpen()
     End Sub
-    ' 2.4 PS起動後
     Public Overridable Sub AfterOpen()
     End Sub
     Public Overridable Sub AfterLoad()

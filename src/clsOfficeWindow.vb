@@ -33,7 +33,7 @@ Namespace Global.Allevo.Office
 
 #Region "起動と終了 (OpenOffice, CloseOffice)"
 
-        ''' <summary>Starts Office unless it is open: 2.3, start, 2.4. False when it could not start.</summary>
+        ''' <summary>Starts Office unless it is open, saving settings before and after the start. False when it could not start.</summary>
         Public Function OpenOffice() As Boolean
             If _IsOpen Then Return True
             _EscapePropertiesBeforeOpen()
@@ -42,7 +42,7 @@ Namespace Global.Allevo.Office
             Return _IsOpen
         End Function
 
-        ''' <summary>Restores the settings (2.6), quits and releases Office. A second call does nothing.</summary>
+        ''' <summary>Restores the settings, quits and releases Office. A second call does nothing.</summary>
         Public Sub CloseOffice()
             If Not _IsOpen Then Exit Sub
             _IsOpen = False
