@@ -113,7 +113,7 @@ Public Class Q1_06
     Protected Overrides Function Mark1() As Boolean
         Dim res As New clsResult
         Try
-            Dim ws As Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets("売上表"), Worksheet)
+            Dim ws As Worksheet = _Excel.App.ActiveWorkbook.Sheets("売上表")
             Dim rg() As String = {"D27", "D31", "D41", "D55", "D81", "D105", "D111", "D125", "D167", "D171", "D181", "D195"}
             For i As Integer = 0 To rg.Length - 1
                 ' Each listed cell must have lost "210" and gained "201" in its displayed text.
@@ -135,7 +135,7 @@ Public Class Q1_06
     Protected Overrides Function Mark2() As Boolean
         Dim res As New clsResult
         Try
-            Dim ws As Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets("商品一覧"), Worksheet)
+            Dim ws As Worksheet = _Excel.App.ActiveWorkbook.Sheets("商品一覧")
             res.AddResult(Not CBool(CType(ws.Columns("B"), Microsoft.Office.Interop.Excel.Range).Hidden))
             res.AddResult(CBool(CType(ws.Columns("C"), Microsoft.Office.Interop.Excel.Range).Hidden))
             res.AddResult(CBool(CType(ws.Columns("D"), Microsoft.Office.Interop.Excel.Range).Hidden))
@@ -180,7 +180,7 @@ Public Class Q1_07
     Protected Overrides Function Mark1() As Boolean
         Dim res As New clsResult
         Try
-            Dim ws As Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Worksheet)
+            Dim ws As Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ' Checks rows 7, 12, 17, 22, 27 and 32.
             For i As Integer = 7 To 32 Step 5
                 If ws.Range("G" & i).SparklineGroups.Count >= 1 Then
@@ -210,7 +210,7 @@ Public Class Q1_07
     Protected Overrides Function Mark2() As Boolean
         Dim res As New clsResult
         Try
-            Dim ws As Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Worksheet)
+            Dim ws As Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             For i As Integer = 7 To 32 Step 5
                 If ws.Range("C" & i & ":F" & i).FormatConditions.Count = 1 Then
                     Dim fc As Microsoft.Office.Interop.Excel.FormatColor
@@ -305,7 +305,7 @@ Public Class Q1_08
     Protected Overrides Function Mark2() As Boolean
         Dim res As New clsResult
         Try
-            Dim ws As Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Worksheet)
+            Dim ws As Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             res.AddResult(ws.AutoFilter.FilterMode)
             ' The filter range must start at A3 and span exactly four columns.
             res.AddResult(ws.AutoFilter.Range.Column = 1)

@@ -40,7 +40,7 @@ Public Class Q1_16
 
         Dim result As New clsResult()
         Try
-            Dim ws As Excel._Worksheet = DirectCast(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim ws As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
 
             Dim values = New String() _
                 {"担当者", "205000", "256021", "241200", "672152", _
@@ -61,27 +61,27 @@ Public Class Q1_16
                 ' C–E must not be, and the colour constants are in Excel's BGR order.
                 Select Case (i Mod 5)
                     Case 0
-                        Dim c As Excel.Range = CType(ws.Cells(i + 2, i Mod 5 + 2), Excel.Range)
+                        Dim c As Excel.Range = ws.Cells(i + 2, i Mod 5 + 2)
                         result.AddResult(CInt(c.Interior.Color) = &H294549)
                         result.AddResult(CInt(c.Font.Color) = &HFFFFFF)
                         result.AddResult(CBool(c.Font.Bold))
                     Case 1
-                        Dim c As Excel.Range = CType(ws.Cells(i + 2, i Mod 5 + 2), Excel.Range)
+                        Dim c As Excel.Range = ws.Cells(i + 2, i Mod 5 + 2)
                         result.AddResult(CInt(c.Interior.Color) = &HD9D9D9)
                         result.AddResult(CInt(c.Font.Color) = 0)
                         result.AddResult(Not CBool(c.Font.Bold))
                     Case 2
-                        Dim c As Excel.Range = CType(ws.Cells(i + 2, i Mod 5 + 2), Excel.Range)
+                        Dim c As Excel.Range = ws.Cells(i + 2, i Mod 5 + 2)
                         result.AddResult(CInt(c.Interior.Color) = &HFFFFFF)
                         result.AddResult(CInt(c.Font.Color) = 0)
                         result.AddResult(Not CBool(c.Font.Bold))
                     Case 3
-                        Dim c As Excel.Range = CType(ws.Cells(i + 2, i Mod 5 + 2), Excel.Range)
+                        Dim c As Excel.Range = ws.Cells(i + 2, i Mod 5 + 2)
                         result.AddResult(CInt(c.Interior.Color) = &HD9D9D9)
                         result.AddResult(CInt(c.Font.Color) = 0)
                         result.AddResult(Not CBool(c.Font.Bold))
                     Case 4
-                        Dim c As Excel.Range = CType(ws.Cells(i + 2, i Mod 5 + 2), Excel.Range)
+                        Dim c As Excel.Range = ws.Cells(i + 2, i Mod 5 + 2)
                         result.AddResult(CInt(c.Interior.Color) = &HFFFFFF)
                         result.AddResult(CInt(c.Font.Color) = 0)
                         result.AddResult(CBool(c.Font.Bold))

@@ -31,7 +31,7 @@ Public Class Q1_17
         Dim result As New clsResult()
 
         Try
-            Dim ws As Excel._Worksheet = DirectCast(_Excel.App.ActiveWorkbook.Sheets("年間"), Excel._Worksheet)
+            Dim ws As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets("年間")
             Dim s As String = CStr(ws.Range("C3").Formula)
 
             ' Either the exact 3-D SUM text or a plain sum of the four quarter cells is accepted.

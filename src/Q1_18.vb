@@ -7,7 +7,7 @@ Public Class Q1_18
         Dim result As New clsResult()
 
         Try
-            Dim ws As Excel._Worksheet = DirectCast(_Excel.App.ActiveWorkbook.Sheets("売上表"), Excel._Worksheet)
+            Dim ws As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets("売上表")
             Dim FDs As Excel.FormatConditions = ws.Range("I4:I213").FormatConditions
             ' Exactly one rule is allowed on each range, so a second rule on the range fails the
             ' question.
@@ -75,7 +75,7 @@ Public Class Q1_18
         Dim result As New clsResult()
 
         Try
-            Dim ws As Excel._Worksheet = DirectCast(_Excel.App.ActiveWorkbook.Worksheets("売上表"), Excel._Worksheet)
+            Dim ws As Excel._Worksheet = _Excel.App.ActiveWorkbook.Worksheets("売上表")
 
             result.AddResult(CStr(ws.Range("E1").Text) = "※商品一覧表")
             ' Hyperlinks(1) throws when E1 has no link, and the Catch turns that into a failure.

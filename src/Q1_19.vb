@@ -6,7 +6,7 @@ Public Class Q1_19
     Protected Overrides Function Mark1() As Boolean
         Dim result As New clsResult()
         Try
-            Dim ws As Excel._Worksheet = DirectCast(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim ws As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
 
             ' The formula text is compared exactly, and the surrounding cells must stay empty.
             result.AddResult(CStr(ws.Range("G4").Formula) = "=MAX(D4:D34)")

@@ -7,7 +7,7 @@ Public Class Q1_20
 
         Dim result As New clsResult()
         Try
-            Dim ws As Excel._Worksheet = DirectCast(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim ws As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             Dim FDs As Excel.FormatConditions = ws.Range("I3:I8").FormatConditions
 
             If FDs.Count = 1 Then

@@ -9,7 +9,7 @@ Public Class Q3_06
             With CType(_Excel.App.ActiveWorkbook.Sheets("10月"), Excel._Worksheet)
                 ' Next is the sheet right after "10月". If "10月" is the last sheet it is Nothing,
                 ' and the step fails.
-                Dim objSheet As Excel._Worksheet = CType(.Next, Excel._Worksheet)
+                Dim objSheet As Excel._Worksheet = .Next
                 If Not IsNothing(objSheet) Then
                     r.AddResult(objSheet.Range("F3").Text = "優待価格（円）")
                     r.AddResult(.Index <> 0)

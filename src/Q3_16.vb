@@ -37,7 +37,7 @@ Public Class Q3_16
         Dim ret As New clsResult 'Mark2
 
         Try
-            Dim sh As Excel._Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ' Column A rows 4 to 23 must display 1001 to 1020, e.g. row 4 shows "1001" and row 23
             ' shows "1020".
             For i = 4 To 23

@@ -6,7 +6,7 @@ Public Class Q3_17
     Protected Overrides Function Mark1() As Boolean
         Dim ret As New clsResult 'Mark1
         Try
-            Dim sh As Excel._Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ' B4:B59 must carry the text format with its literal suffix.
             ret.AddResult(CStr(sh.Range("B4:B59").NumberFormat) = "@""線""")
             ' The cells just outside B4:B59 on each side must not carry it, so the format was
@@ -25,7 +25,7 @@ Public Class Q3_17
     Protected Overrides Function Mark2() As Boolean
         Dim ret As New clsResult
         Try
-            Dim sh As Excel._Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ' Both spellings display the same suffix: one quoted literal, or two adjacent quoted
             ' literals.
             ret.AddResult(CStr(sh.Range("I1").NumberFormat) = "yyyy/mm/dd""現在""" Or CStr(sh.Range("I1").NumberFormat) = "yyyy/mm/dd""現""""在""")

@@ -24,7 +24,7 @@ Public Class Q3_19
     Protected Overrides Function Mark1() As Boolean
         Dim ret As New clsResult
         Try
-            Dim sh As Excel._Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ret.AddResult(_IsCorrectNumberFormat(sh.Range("C4:C13")))
             ret.AddResult(_IsCorrectNumberFormat(sh.Range("E4:E13")))
             ' The cells bordering the two columns must not have the format.
@@ -42,7 +42,7 @@ Public Class Q3_19
     Protected Overrides Function Mark2() As Boolean
         Dim ret As New clsResult
         Try
-            Dim sh As Excel._Worksheet = CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
 
             For i = 4 To 13
                 Dim vl As String = CStr(sh.Range(GetRangeString(6, i)).Formula)

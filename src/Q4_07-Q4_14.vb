@@ -9,8 +9,8 @@ Public Class Q4_07
 
         Try
             Dim good As Boolean = False
-            Dim wb As Excel.Workbook = CType(_Excel.App, Excel._Application).ActiveWorkbook
-            Dim shA As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets("1-A"), Excel._Worksheet)
+            Dim wb As Excel.Workbook = _Excel.App.ActiveWorkbook
+            Dim shA As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets("1-A")
             Dim shNew As Excel._Worksheet
             ' At least four sheets are needed: the three originals plus the copy.
             If wb.Sheets.Count >= 4 Then
@@ -57,9 +57,9 @@ Public Class Q4_07
         Dim rst As New clsResult
 
         Try
-            Dim tabA As Excel.Tab = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets("1-A"), Excel._Worksheet).Tab
-            Dim tabB As Excel.Tab = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets("1-B"), Excel._Worksheet).Tab
-            Dim tabC As Excel.Tab = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets("1-C"), Excel._Worksheet).Tab
+            Dim tabA As Excel.Tab = CType(_Excel.App.ActiveWorkbook.Sheets("1-A"), Excel._Worksheet).Tab
+            Dim tabB As Excel.Tab = CType(_Excel.App.ActiveWorkbook.Sheets("1-B"), Excel._Worksheet).Tab
+            Dim tabC As Excel.Tab = CType(_Excel.App.ActiveWorkbook.Sheets("1-C"), Excel._Worksheet).Tab
 
             rst.AddResult(tabB.ColorIndex = 33)
             rst.AddResult(tabB.ThemeColor = 0)
@@ -87,7 +87,7 @@ Public Class Q4_08
         Dim rst As New clsResult
 
         Try
-            Dim sh As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Worksheets("成分表"), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Worksheets("成分表")
 
             rst.AddResult(CStr(sh.Range("A12").Text) = "※チェック表を参照する")
             ' Hyperlinks(1) throws when A12 has no link, which the catch records as a failure.
@@ -109,7 +109,7 @@ Public Class Q4_08
         Dim rst As New clsResult
 
         Try
-            Dim sh As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets("成分表"), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets("成分表")
 
             ' Every comment on the sheet must be gone, while the text of H7 stays unchanged.
             rst.AddResult(sh.Comments.Count = 0)
@@ -131,7 +131,7 @@ Public Class Q4_09
         Dim rst As New clsResult
 
         Try
-            Dim sh As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets("東日本"), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets("東日本")
             Dim ary As String() = { _
                 "伝票№", "2011/4/1", "東京", "金田良子", "デジタルカメラ活用", "1,000", "60", "25,000", "122", _
                 "2011/4/2", "埼玉", "山崎健一", "はじめてでもわかるJava入門", "2,800", "15", "27,000", "112", _
@@ -157,7 +157,7 @@ Public Class Q4_09
         Dim rst As New clsResult
 
         Try
-            With CType(_Excel.App, Excel._Application).ActiveWorkbook
+            With _Excel.App.ActiveWorkbook
                 Dim intBook As Integer = 0
                 For Each sh As Excel.Worksheet In .Worksheets
                     ' Both regional sheets must still exist.
@@ -189,7 +189,7 @@ Public Class Q4_10
         Dim rst As New clsResult
 
         Try
-            Dim sh As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ' WrapText over cells with mixed settings returns Null, which CBool cannot convert, so
             ' the catch records a failure. Each range must be uniformly wrapped or uniformly
             ' unwrapped.
@@ -208,7 +208,7 @@ Public Class Q4_10
         Dim rst As New clsResult
 
         Try
-            Dim sh As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ' As with WrapText, a mixed alignment returns Null and CInt throws, which counts as a
             ' failure.
             rst.AddResult(CInt(sh.Range("C4:E31").VerticalAlignment) = Excel.XlVAlign.xlVAlignTop)
@@ -230,7 +230,7 @@ Public Class Q4_11
         Dim rst As New clsResult
 
         Try
-            Dim sh As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ' The address checks below also rule out one merge spanning F1:G2. Each row must be
             ' merged on its own.
             rst.AddResult(sh.Range("F1").MergeArea.Count = 2)
@@ -254,7 +254,7 @@ Public Class Q4_11
         Dim rst As New clsResult
 
         Try
-            Dim bk As Excel.Workbook = CType(_Excel.App, Excel._Application).ActiveWorkbook
+            Dim bk As Excel.Workbook = _Excel.App.ActiveWorkbook
             ' This is an exact text match on the refers-to formula, so the references must be
             ' absolute and on Sheet1.
             rst.AddResult(bk.Names.Item("基本給").Value = "=Sheet1!$E$5:$E$15")
@@ -275,8 +275,8 @@ Public Class Q4_12
         Dim rst As New clsResult
 
         Try
-            Dim sh As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets("講座一覧"), Excel._Worksheet)
-            Dim sh2 As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets("開始日一覧"), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets("講座一覧")
+            Dim sh2 As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets("開始日一覧")
 
             ' The validation must reach all of B4:B38 on 開始日一覧 and none of the cells just outside
             ' it.
@@ -314,7 +314,7 @@ Public Class Q4_12
         Dim rst As New clsResult
 
         Try
-            Dim bk As Excel.Workbook = CType(_Excel.App, Excel._Application).ActiveWorkbook
+            Dim bk As Excel.Workbook = _Excel.App.ActiveWorkbook
             rst.AddResult(bk.Names.Item("講座詳細").Value = "=講座一覧!$B$4:$H$38")
 
             Dim nameFlg As Boolean = False
@@ -343,7 +343,7 @@ Public Class Q4_13
         Dim rst As New clsResult
 
         Try
-            Dim sh As Excel._Worksheet = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets(1), Excel._Worksheet)
+            Dim sh As Excel._Worksheet = _Excel.App.ActiveWorkbook.Sheets(1)
             ' The first shape must be a chart object, or the cast throws and the task fails.
             Dim chart As Excel._Chart = CType(CType(sh.Shapes.Item(1).OLEFormat.Object, Excel.ChartObject).Chart, Excel._Chart)
             rst.AddResult(CInt(chart.ChartStyle) = 38)
@@ -371,7 +371,7 @@ Public Class Q4_13
                 nt = docXml.NameTable
                 nsmgr = New XmlNamespaceManager(nt)
                 clsXml.AddNamespace(nsmgr)
-                PathUnzip = WriteExcelXML(CType(_Excel.App, Excel.Application))
+                PathUnzip = WriteExcelXML(_Excel.App)
                 ' An empty path means the workbook XML could not be written. Returning here still
                 ' runs the Finally below.
                 If PathUnzip.Length <= 0 Then
@@ -419,7 +419,7 @@ Public Class Q4_14
     Public Overrides Sub AfterClose()
         ' Full screen belongs to the Excel application, not the workbook, so it would stay on
         ' after the workbook closes.
-        CType(_Excel.App, Excel._Application).DisplayFullScreen = False
+        _Excel.App.DisplayFullScreen = False
         MyBase.AfterClose()
     End Sub
 
@@ -427,7 +427,7 @@ Public Class Q4_14
         Dim rst As New clsResult
 
         Try
-            Dim win As Excel.Window = CType(_Excel.App, Excel._Application).ActiveWindow
+            Dim win As Excel.Window = _Excel.App.ActiveWindow
             ' The active window must be back in Normal view.
             rst.AddResult(win.View = Excel.XlWindowView.xlNormalView)
 
@@ -442,7 +442,7 @@ Public Class Q4_14
         Dim rst As New clsResult
 
         Try
-            Dim lst As Excel.ListObject = CType(CType(_Excel.App, Excel._Application).ActiveWorkbook.Sheets(1), Excel._Worksheet).ListObjects(1)
+            Dim lst As Excel.ListObject = CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet).ListObjects(1)
 
             rst.AddResult(lst.AutoFilter.FilterMode)
             ' Filters(n) is indexed by table column. Column 4 needs one criterion, and column 5
