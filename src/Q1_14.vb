@@ -34,7 +34,7 @@ Public Class Q1_14
             Dim tb As Excel.Tab
 
             tb = CType(_Excel.App.ActiveWorkbook.Sheets("年間"), Excel._Worksheet).Tab
-            objResult.AddResult(CInt(tb.ColorIndex) = -4142) 'xlNone
+            objResult.AddResult(CInt(tb.ColorIndex) = Excel.XlColorIndex.xlColorIndexNone)
             ' The summary tab must have neither a palette colour nor a theme colour.
             objResult.AddResult(tb.ThemeColor() = 0)
 

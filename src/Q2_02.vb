@@ -27,16 +27,16 @@ Public Class Q2_02
                 ret.AddResult(CStr(style.Font.Name) = "ＭＳ Ｐ明朝")
                 ret.AddResult(CDbl(style.Font.Size) = 11)
                 ret.AddResult(style.Font.Bold)
-                ' All four edges must report no line style, together with weight 2 (xlThin) and
+                ' All four edges must report no line style, together with a thin weight and
                 ' colour 0. All of these are compared exactly as given.
                 ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle) = Excel.XlLineStyle.xlLineStyleNone)
                 ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle) = Excel.XlLineStyle.xlLineStyleNone)
                 ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle) = Excel.XlLineStyle.xlLineStyleNone)
                 ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle) = Excel.XlLineStyle.xlLineStyleNone)
-                ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeTop).Weight) = 2)
-                ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeBottom).Weight) = 2)
-                ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeLeft).Weight) = 2)
-                ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeRight).Weight) = 2)
+                ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeTop).Weight) = Excel.XlBorderWeight.xlThin)
+                ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeBottom).Weight) = Excel.XlBorderWeight.xlThin)
+                ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeLeft).Weight) = Excel.XlBorderWeight.xlThin)
+                ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeRight).Weight) = Excel.XlBorderWeight.xlThin)
                 ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeTop).Color) = 0)
                 ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeBottom).Color) = 0)
                 ret.AddResult(CInt(style.Borders(Excel.XlBordersIndex.xlEdgeLeft).Color) = 0)

@@ -16,13 +16,13 @@ Public Class Q2_07
             formatsValue = sheetValue.Range("B4:L19").FormatConditions
             If formatsValue.Count = 1 Then
                 Dim formatValue As FormatCondition = formatsValue.Item(1)
-                ' Type 1 is a cell-value rule and 2 is a formula rule. Either way the test is a
+                ' A cell-value rule and a formula rule are both accepted. Either way the test is a
                 ' value of at least 5.
-                If formatValue.Type = 1 Then
+                If formatValue.Type = XlFormatConditionType.xlCellValue Then
                     myResult.AddResult(formatValue.Formula1 = "=5")
                     myResult.AddResult(formatValue.Operator = XlFormatConditionOperator.xlGreaterEqual)
-                ElseIf formatValue.Type = 2 Then
-                    myResult.AddResult(formatValue.Type = 2)
+                ElseIf formatValue.Type = XlFormatConditionType.xlExpression Then
+                    myResult.AddResult(formatValue.Type = XlFormatConditionType.xlExpression)
                     myResult.AddResult(formatValue.Formula1 = "=B4>=5" Or formatValue.Formula1 = "=5<=B4")
                 Else
                     myResult.AddResult(False)

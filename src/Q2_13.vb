@@ -44,44 +44,43 @@ Public Class Q2_13
             For Each SheetName In SheetNames
                 Dim ws As Excel._Worksheet
                 ws = _Excel.App.ActiveWorkbook.Sheets(SheetName)
-                ' LineStyle 1 is xlContinuous. Inside vertical lines are not checked.
-                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = 1)
-                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = 1)
-                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = 1)
-                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = 1)
-                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlInsideHorizontal).LineStyle = 1)
+                ' Inside vertical lines are not checked.
+                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = Excel.XlLineStyle.xlContinuous)
+                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = Excel.XlLineStyle.xlContinuous)
+                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = Excel.XlLineStyle.xlContinuous)
+                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = Excel.XlLineStyle.xlContinuous)
+                result.AddResult(ws.Range("A3:L14").Borders(Excel.XlBordersIndex.xlInsideHorizontal).LineStyle = Excel.XlLineStyle.xlContinuous)
 
                 ' On a multi-cell range, Interior.Color gives one value only when every cell
                 ' shares it, so a mixed fill fails.
                 result.AddResult(ws.Range("A3:L3").Interior.Color = 9420794)
 
-                ' -4142 is xlLineStyleNone. A2's bottom edge is the table's top edge, so it must
+                ' A2's bottom edge is the table's top edge, so it must
                 ' be continuous while its other sides stay blank.
-                result.AddResult(ws.Range("A2").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = -4142)
-                result.AddResult(ws.Range("A2").Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = -4142)
-                result.AddResult(ws.Range("A2").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = -4142)
-                result.AddResult(ws.Range("A2").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = 1)
-                ' 16777215 is &HFFFFFF, every channel 255, which is white.
-                result.AddResult(ws.Range("A2").Interior.Color = 16777215)
+                result.AddResult(ws.Range("A2").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
+                result.AddResult(ws.Range("A2").Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
+                result.AddResult(ws.Range("A2").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
+                result.AddResult(ws.Range("A2").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = Excel.XlLineStyle.xlContinuous)
+                result.AddResult(ws.Range("A2").Interior.Color = Excel.XlRgbColor.rgbWhite)
 
                 ' A15's top edge is the table's bottom edge. This confirms no border spills below
                 ' row 14.
-                result.AddResult(ws.Range("A15").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = 1)
-                result.AddResult(ws.Range("A15").Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = -4142)
-                result.AddResult(ws.Range("A15").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = -4142)
-                result.AddResult(ws.Range("A15").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = -4142)
+                result.AddResult(ws.Range("A15").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = Excel.XlLineStyle.xlContinuous)
+                result.AddResult(ws.Range("A15").Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
+                result.AddResult(ws.Range("A15").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
+                result.AddResult(ws.Range("A15").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
 
-                result.AddResult(ws.Range("A4:L14").Interior.Color = 16777215)
+                result.AddResult(ws.Range("A4:L14").Interior.Color = Excel.XlRgbColor.rgbWhite)
 
                 ' M14's left edge is the table's right edge. Its other sides confirm no border
                 ' spills past column L.
-                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = -4142)
-                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = 1)
-                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = -4142)
-                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = -4142)
-                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlInsideHorizontal).LineStyle = -4142)
+                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlEdgeTop).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
+                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlEdgeLeft).LineStyle = Excel.XlLineStyle.xlContinuous)
+                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
+                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
+                result.AddResult(ws.Range("M14").Borders(Excel.XlBordersIndex.xlInsideHorizontal).LineStyle = Excel.XlLineStyle.xlLineStyleNone)
 
-                result.AddResult(ws.Range("M14").Interior.Color = 16777215)
+                result.AddResult(ws.Range("M14").Interior.Color = Excel.XlRgbColor.rgbWhite)
             Next
 
         Catch ex As Exception

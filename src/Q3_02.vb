@@ -49,16 +49,15 @@ Inherits clsExcelQuest
                 r.AddResult(CInt(.Range("A12:F12").Interior.Color) = 14936812)
                 r.AddResult(CInt(.Range("A13:F13").Interior.Color) = 16777215)
 
-                ' -4142 is xlNone and 2 is xlThin. A1 must have no border at all.
-                r.AddResult(CInt(.Range("A1:A1").Borders.LineStyle) = -4142)
+                ' A1 must have no border at all.
+                r.AddResult(CInt(.Range("A1:A1").Borders.LineStyle) = XlLineStyle.xlLineStyleNone)
                 r.AddResult(CInt(.Range("A1:A1").Borders.Color) = 0)
-                r.AddResult(CInt(.Range("A1:A1").Borders.Weight) = 2)
+                r.AddResult(CInt(.Range("A1:A1").Borders.Weight) = XlBorderWeight.xlThin)
 
-                ' 1 is xlContinuous, so every cell in A3:F13 must carry the same thin black
-                ' border.
-                r.AddResult(CInt(.Range("A3:F13").Borders.LineStyle) = 1)
+                ' Every cell in A3:F13 must carry the same thin black border.
+                r.AddResult(CInt(.Range("A3:F13").Borders.LineStyle) = XlLineStyle.xlContinuous)
                 r.AddResult(CInt(.Range("A3:F13").Borders.Color) = 0)
-                r.AddResult(CInt(.Range("A3:F13").Borders.Weight) = 2)
+                r.AddResult(CInt(.Range("A3:F13").Borders.Weight) = XlBorderWeight.xlThin)
 
                 ' The header row and the body are checked as whole ranges. One differing cell
                 ' leaves the property without a single value and fails the check.

@@ -18,11 +18,11 @@ Public Class Q3_05
                 r.AddResult(Not IsNothing(.Range("A5:J36").Style))
                 ' Borders are sampled on the header row and the four corner cells of A5:J36, not
                 ' on every cell.
-                r.AddResult(.Range("A5:J5").Borders.LineStyle = 1)
-                r.AddResult(.Range("A6").Borders.LineStyle = 1)
-                r.AddResult(.Range("J6").Borders.LineStyle = 1)
-                r.AddResult(.Range("A36").Borders.LineStyle = 1)
-                r.AddResult(.Range("J36").Borders.LineStyle = 1)
+                r.AddResult(.Range("A5:J5").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
+                r.AddResult(.Range("A6").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
+                r.AddResult(.Range("J6").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
+                r.AddResult(.Range("A36").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
+                r.AddResult(.Range("J36").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
 
                 r.AddResult(.Range("A5").Text = "月日")
                 r.AddResult(.Range("J5").Text = "入金確認")

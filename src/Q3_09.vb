@@ -61,8 +61,8 @@ Public Class Q3_09
                 r.AddResult(Not .HasDataTable)
                 r.AddResult(.HasLegend)
                 r.AddResult(.Legend.IncludeInLayout)
-                r.AddResult(.Legend.Position = -4160)
-                r.AddResult(.PlotArea.Position = -4105)
+                r.AddResult(.Legend.Position = Excel.XlLegendPosition.xlLegendPositionTop)
+                r.AddResult(.PlotArea.Position = Excel.XlChartElementPosition.xlChartElementPositionAutomatic)
             End With
         Catch ex As Exception
             r.AddResult(False)

@@ -117,23 +117,22 @@ Public Class Q3_13
                 rslt.AddResult(.Range("H2").Text = "1,200")
                 rslt.AddResult(.Range("G3").Text = "子供入場料")
                 rslt.AddResult(.Range("H3").Text = "600")
-                ' Weight 2 and LineStyle 1 are the values of xlThin and xlContinuous.
-                rslt.AddResult(.Range("G2").Borders.Weight = 2)
+                rslt.AddResult(.Range("G2").Borders.Weight = Excel.XlBorderWeight.xlThin)
                 rslt.AddResult(.Range("G2").Borders.Color = 0)
-                rslt.AddResult(.Range("G2").Borders.LineStyle = 1)
+                rslt.AddResult(.Range("G2").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
                 rslt.AddResult(.Range("G2").Interior.Color = 14470546)
-                rslt.AddResult(.Range("H2").Borders.Weight = 2)
+                rslt.AddResult(.Range("H2").Borders.Weight = Excel.XlBorderWeight.xlThin)
                 rslt.AddResult(.Range("H2").Borders.Color = 0)
-                rslt.AddResult(.Range("H2").Borders.LineStyle = 1)
+                rslt.AddResult(.Range("H2").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
                 rslt.AddResult(.Range("H2").Interior.Color = Excel.XlRgbColor.rgbWhite)
 
-                rslt.AddResult(.Range("G3").Borders.Weight = 2)
+                rslt.AddResult(.Range("G3").Borders.Weight = Excel.XlBorderWeight.xlThin)
                 rslt.AddResult(.Range("G3").Borders.Color = 0)
-                rslt.AddResult(.Range("G3").Borders.LineStyle = 1)
+                rslt.AddResult(.Range("G3").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
                 rslt.AddResult(.Range("G3").Interior.Color = 14470546)
-                rslt.AddResult(.Range("H3").Borders.Weight = 2)
+                rslt.AddResult(.Range("H3").Borders.Weight = Excel.XlBorderWeight.xlThin)
                 rslt.AddResult(.Range("H3").Borders.Color = 0)
-                rslt.AddResult(.Range("H3").Borders.LineStyle = 1)
+                rslt.AddResult(.Range("H3").Borders.LineStyle = Excel.XlLineStyle.xlContinuous)
                 rslt.AddResult(.Range("H3").Interior.Color = Excel.XlRgbColor.rgbWhite)
 
                 rslt.AddResult(.Range("I1").Text = "")
@@ -143,22 +142,22 @@ Public Class Q3_13
 
                 ' I1:J2 must stay empty, with no border line and a white fill, so nothing was
                 ' added outside G2:H3.
-                rslt.AddResult(.Range("I1").Borders.Weight = 2)
+                rslt.AddResult(.Range("I1").Borders.Weight = Excel.XlBorderWeight.xlThin)
                 rslt.AddResult(.Range("I1").Borders.Color = 0)
                 rslt.AddResult(.Range("I1").Borders.LineStyle = Excel.XlLineStyle.xlLineStyleNone)
                 rslt.AddResult(.Range("I1").Interior.Color = Excel.XlRgbColor.rgbWhite)
 
-                rslt.AddResult(.Range("J1").Borders.Weight = 2)
+                rslt.AddResult(.Range("J1").Borders.Weight = Excel.XlBorderWeight.xlThin)
                 rslt.AddResult(.Range("J1").Borders.Color = 0)
                 rslt.AddResult(.Range("J1").Borders.LineStyle = Excel.XlLineStyle.xlLineStyleNone)
                 rslt.AddResult(.Range("J1").Interior.Color = Excel.XlRgbColor.rgbWhite)
 
-                rslt.AddResult(.Range("I2").Borders.Weight = 2)
+                rslt.AddResult(.Range("I2").Borders.Weight = Excel.XlBorderWeight.xlThin)
                 rslt.AddResult(.Range("I2").Borders.Color = 0)
                 rslt.AddResult(.Range("I2").Borders.LineStyle = Excel.XlLineStyle.xlLineStyleNone)
                 rslt.AddResult(.Range("I2").Interior.Color = Excel.XlRgbColor.rgbWhite)
 
-                rslt.AddResult(.Range("J2").Borders.Weight = 2)
+                rslt.AddResult(.Range("J2").Borders.Weight = Excel.XlBorderWeight.xlThin)
                 rslt.AddResult(.Range("J2").Borders.Color = 0)
                 rslt.AddResult(.Range("J2").Borders.LineStyle = Excel.XlLineStyle.xlLineStyleNone)
                 rslt.AddResult(.Range("J2").Interior.Color = Excel.XlRgbColor.rgbWhite)
@@ -216,7 +215,7 @@ Public Class Q3_14
             ' first shape is inspected.
             If CType(_Excel.App.ActiveWorkbook.Sheets("観測記録"), Excel.Worksheet).Shapes.Count > 0 Then
                 With CType(_Excel.App.ActiveWorkbook.Sheets("観測記録"), Excel.Worksheet).Shapes.Item(1)
-                    rslt.AddResult(.Chart.ChartType = -4111)
+                    rslt.AddResult(.Chart.ChartType = Excel.Constants.xlCombination)
                     rslt.AddResult(CType(.Chart.SeriesCollection, Excel.SeriesCollection).Count = 2)
                     ' The SERIES text fixes the name cell, the category range A4:A15, the
                     ' value range and the plot order. Any other source range or order fails.

@@ -221,8 +221,7 @@ Public Class Q3_24 : Inherits clsExcelQuest
                 myResult.AddResult(myRangeB3.ReadingOrder = Excel.Constants.xlContext)
                 myResult.AddResult(Not myRangeB3.MergeCells)
                 myResult.AddResult(myRangeB3.NumberFormat = "G/標準")
-                ' 16777215 is &HFFFFFF, white.
-                myResult.AddResult(myRangeB3.Font.Color = 16777215)
+                myResult.AddResult(myRangeB3.Font.Color = Excel.XlRgbColor.rgbWhite)
                 myResult.AddResult(myRangeB3.Font.Name = "ＭＳ Ｐゴシック")
                 myResult.AddResult(myRangeB3.Font.Size = 10)
                 myResult.AddResult(myRangeB3.Font.Bold)
@@ -278,8 +277,8 @@ Public Class Q3_24 : Inherits clsExcelQuest
                 myResult.AddResult(myRangeB.Font.Size = 11)
                 myResult.AddResult(Not myRangeB.Font.Bold)
                 ' Odd rows carry no fill, unlike the even rows checked above.
-                myResult.AddResult(myRangeB.Interior.Color = 16777215)
-                myResult.AddResult(myRangeB.Interior.Pattern = -4142)
+                myResult.AddResult(myRangeB.Interior.Color = Excel.XlRgbColor.rgbWhite)
+                myResult.AddResult(myRangeB.Interior.Pattern = Excel.Constants.xlNone)
                 myResult.AddResult(myRangeB.Interior.PatternColor = 0)
                 myResult.AddResult(myRangeB.Locked)
                 

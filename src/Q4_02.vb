@@ -14,9 +14,9 @@ Public Class Q4_02
                         ' sheet right after it must be a worksheet whose used range is exactly one
                         ' cell, as on a blank sheet. The loop stops at that first large sheet
                         ' whether or not its neighbour matches.
-                        If ws.UsedRange.Count > 100 And ws.Type = -4167 Then
+                        If ws.UsedRange.Count > 100 And ws.Type = Excel.XlSheetType.xlWorksheet Then
                             If Not IsNothing(ws.Next) Then
-                                If CType(ws.Next, Excel.Worksheet).Type = -4167 And CType(ws.Next, Excel.Worksheet).UsedRange.Count = 1 Then
+                                If CType(ws.Next, Excel.Worksheet).Type = Excel.XlSheetType.xlWorksheet And CType(ws.Next, Excel.Worksheet).UsedRange.Count = 1 Then
                                     myIsFound = True
                                     Exit For
                                 Else
@@ -46,7 +46,7 @@ Public Class Q4_02
                     For Each ws As Excel.Worksheet In .Sheets
                         ' Only the first worksheet with a one-cell used range is checked, and it
                         ' must be named 成分表.
-                        If ws.UsedRange.Count = 1 And ws.Type = -4167 Then
+                        If ws.UsedRange.Count = 1 And ws.Type = Excel.XlSheetType.xlWorksheet Then
                             If ws.Name = "成分表" Then
                                 myIsFound = True
                                 Exit For

@@ -64,11 +64,11 @@ Public Class Q4_07
             rst.AddResult(tabB.ColorIndex = 33)
             rst.AddResult(tabB.ThemeColor = 0)
 
-            ' -4142 is xlColorIndexNone, meaning the tab has no colour.
-            rst.AddResult(tabA.ColorIndex = -4142)
+            ' 1-A and 1-C must have no tab colour.
+            rst.AddResult(tabA.ColorIndex = Excel.XlColorIndex.xlColorIndexNone)
             rst.AddResult(tabA.ThemeColor = 0)
 
-            rst.AddResult(tabC.ColorIndex = -4142)
+            rst.AddResult(tabC.ColorIndex = Excel.XlColorIndex.xlColorIndexNone)
             rst.AddResult(tabC.ThemeColor = 0)
 
         Catch ex As Exception

@@ -253,29 +253,29 @@ Public Class Q4_23
             For Each condition As Excel.FormatCondition In ThisSheet.Range("F5:F34").FormatConditions
                 Select Case condition.Formula1
                     Case "=" & Chr(34) & "ツイン" & Chr(34)
-                        _Result.AddResult(condition.Type = 1)   'セル数値
-                        _Result.AddResult(condition.Operator = 3)   '次の値と等しい
+                        _Result.AddResult(condition.Type = Excel.XlFormatConditionType.xlCellValue)
+                        _Result.AddResult(condition.Operator = Excel.XlFormatConditionOperator.xlEqual)
                         ' Interior.Color is BGR: &HC0FF& is red 255, green 192, blue 0.
                         _Result.AddResult(condition.Interior.Color = &HC0FF&)   '黄色
                         _Result.AddResult(condition.Interior.TintAndShade = 0)
                         _Result.AddResult(condition.StopIfTrue = False)
                         IsTwin(0) = True
                     Case "=" & Chr(34) & "シングル" & Chr(34)
-                        _Result.AddResult(condition.Type = 1)   'セル数値
-                        _Result.AddResult(condition.Operator = 3)   '次の値と等しい
+                        _Result.AddResult(condition.Type = Excel.XlFormatConditionType.xlCellValue)
+                        _Result.AddResult(condition.Operator = Excel.XlFormatConditionOperator.xlEqual)
                         ' &H50B4F8 is red 248, green 180, blue 80.
                         _Result.AddResult(condition.Interior.Color = &H50B4F8)   '薄オレンジ
                         _Result.AddResult(condition.Interior.TintAndShade = 0)
                         _Result.AddResult(condition.StopIfTrue = False)
                         IsTwin(1) = True
                     Case "=NOT(ISERROR(SEARCH(""ツイン"",F5)))"
-                        _Result.AddResult(condition.Type = 9)   '指定の値を含む
+                        _Result.AddResult(condition.Type = Excel.XlFormatConditionType.xlTextString)
                         _Result.AddResult(condition.Interior.Color = &HC0FF&)   '黄色
                         _Result.AddResult(condition.Interior.TintAndShade = 0)
                         _Result.AddResult(condition.StopIfTrue = False)
                         IsTwin(0) = True
                     Case "=NOT(ISERROR(SEARCH(""シングル"",F5)))"
-                        _Result.AddResult(condition.Type = 9)   '指定の値を含む
+                        _Result.AddResult(condition.Type = Excel.XlFormatConditionType.xlTextString)
                         _Result.AddResult(condition.Interior.Color = &H50B4F8)   '薄オレンジ
                         _Result.AddResult(condition.Interior.TintAndShade = 0)
                         _Result.AddResult(condition.StopIfTrue = False)
@@ -315,8 +315,8 @@ Public Class Q4_23
             ' Only the first condition on H5:H34 is graded; Item(1) throws when there is none,
             ' which fails through the Catch.
             condition = ThisSheet.Range("H5:H34").FormatConditions.Item(1)
-            _Result.AddResult(condition.Type = 1)   'セル数値
-            _Result.AddResult(condition.Operator = 5)   'より大きい
+            _Result.AddResult(condition.Type = Excel.XlFormatConditionType.xlCellValue)
+            _Result.AddResult(condition.Operator = Excel.XlFormatConditionOperator.xlGreater)
             _Result.AddResult(condition.Formula1 = "=12000")
             _Result.AddResult(condition.Font.Color = 0)   '黒
             _Result.AddResult(condition.Font.TintAndShade = 0)

@@ -25,12 +25,12 @@ Public Class Q5_07 : Inherits clsExcelQuest
                     oRes.AddResult(fcon.ShowIconOnly = False)
                     '数値が25％以上50％未満は"3"（黄）、50％～75％未満は"4"（黄、黒白）
                     'アイコンセットのルールに従う
-                    oRes.AddResult(fcon.IconCriteria(2).Type = 3)
+                    oRes.AddResult(fcon.IconCriteria(2).Type = Excel.XlConditionValueTypes.xlConditionValuePercent)
                     ' Thresholds 25, 50 and 75 split the values into four icon bands.
                     oRes.AddResult(fcon.IconCriteria(2).Value = 25)
-                    oRes.AddResult(fcon.IconCriteria(3).Type = 3)
+                    oRes.AddResult(fcon.IconCriteria(3).Type = Excel.XlConditionValueTypes.xlConditionValuePercent)
                     oRes.AddResult(fcon.IconCriteria(3).Value = 50)
-                    oRes.AddResult(fcon.IconCriteria(4).Type = 3)
+                    oRes.AddResult(fcon.IconCriteria(4).Type = Excel.XlConditionValueTypes.xlConditionValuePercent)
                     oRes.AddResult(fcon.IconCriteria(4).Value = 75)
 
                     'アイコンスタイル 3-Colored Flags

@@ -72,8 +72,8 @@ Public Class Q5_10
                 fc = ws.Range("C4:C43").FormatConditions.Item(1)
 
                 objResult.AddResult(fc.Type = Microsoft.Office.Interop.Excel.XlFormatConditionType.xlAboveAverageCondition)
-                ' 0 is xlAboveAverage, so a below-average or equal-or-above rule fails.
-                objResult.AddResult(fc.AboveBelow = 0)
+                ' A below-average or equal-or-above rule fails.
+                objResult.AddResult(fc.AboveBelow = Microsoft.Office.Interop.Excel.XlAboveBelow.xlAboveAverage)
                 objResult.AddResult(fc.Interior.Color = 13551615)
                 objResult.AddResult(fc.Font.Color = 393372)
                 ' CInt rounds to the nearest integer, so any tint from -0.5 to 0.5 passes as 0.

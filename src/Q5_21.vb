@@ -68,12 +68,11 @@ Public Class Q5_21
         Try
             ' True converts to -1, which equals xlSheetVisible.
             ClsResult.AddResult(CInt(_Excel.App.ActiveWorkbook.Sheets("年間").Visible) = True)
-            ' 0 is xlSheetHidden. xlSheetVeryHidden is 2, so a very hidden sheet fails these
-            ' checks.
-            ClsResult.AddResult(_Excel.App.ActiveWorkbook.Sheets("1～3月号").Visible = 0)
-            ClsResult.AddResult(_Excel.App.ActiveWorkbook.Sheets("4～6月号").Visible = 0)
-            ClsResult.AddResult(_Excel.App.ActiveWorkbook.Sheets("7～9月号").Visible = 0)
-            ClsResult.AddResult(_Excel.App.ActiveWorkbook.Sheets("10～12月号").Visible = 0)
+            ' A very hidden sheet fails these checks.
+            ClsResult.AddResult(_Excel.App.ActiveWorkbook.Sheets("1～3月号").Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetHidden)
+            ClsResult.AddResult(_Excel.App.ActiveWorkbook.Sheets("4～6月号").Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetHidden)
+            ClsResult.AddResult(_Excel.App.ActiveWorkbook.Sheets("7～9月号").Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetHidden)
+            ClsResult.AddResult(_Excel.App.ActiveWorkbook.Sheets("10～12月号").Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetHidden)
         Catch ex As Exception
             ClsResult.AddResult(False)
         End Try

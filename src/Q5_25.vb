@@ -11,8 +11,7 @@ Public Class Q5_25
                 Dim Range As Microsoft.Office.Interop.Excel.Range = Ws.Cells(3, 2 + X)
                 ClsResult.AddResult(CStr(Range.Text) = Strs(X))
                 ClsResult.AddResult(CInt(Range.Interior.Color) = 13020235)
-                ' 16777215 is &HFFFFFF, white.
-                ClsResult.AddResult(CInt(Range.Font.Color) = 16777215)
+                ClsResult.AddResult(CInt(Range.Font.Color) = Microsoft.Office.Interop.Excel.XlRgbColor.rgbWhite)
                 ClsResult.AddResult(CBool(Range.Font.Bold))
             Next
 

@@ -3,6 +3,7 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Enum Constants
         xlCenter = -4108
+        xlCombination = -4111
         xlContext = -5002
         xlLeft = -4131
         xlNone = -4142
