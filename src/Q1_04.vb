@@ -10,17 +10,17 @@ Public Class Q1_04
     Protected Overrides Function Mark1() As Boolean
         Dim rs As New clsResult
         Dim idx As Integer
-        Dim v5wb As Microsoft.Office.Interop.Excel._Worksheet
+        Dim sheet As Microsoft.Office.Interop.Excel._Worksheet
 
         Try
-            v5wb = _Excel.App.ActiveWorkbook.Sheets.Item(1)
+            sheet = _Excel.App.ActiveWorkbook.Sheets.Item(1)
             ' =IF と =でない を見分ける
             idx = 0
             ' D6 decides which of the two equivalent formula forms was used. D7 to D10 must then
             ' use the same form.
-            If v5wb.Range("D6").Formula = "=IF(C6>=B6,""○"",""×"")" Then
+            If sheet.Range("D6").Formula = "=IF(C6>=B6,""○"",""×"")" Then
                 idx = 1
-            ElseIf v5wb.Range("D6").Formula = "=IF(B6<=C6,""○"",""×"")" Then
+            ElseIf sheet.Range("D6").Formula = "=IF(B6<=C6,""○"",""×"")" Then
                 idx = 2
             End If
 
@@ -30,16 +30,16 @@ Public Class Q1_04
                 For i = 7 To 10
                     If idx = 1 Then
                         ' For example, i = 8 expects =IF(C8>=B8,"○","×").
-                        rs.AddResult(v5wb.Range("D" & i).Formula = "=IF(C" & i & ">=B" & i & ",""○"",""×"")")
+                        rs.AddResult(sheet.Range("D" & i).Formula = "=IF(C" & i & ">=B" & i & ",""○"",""×"")")
                     Else
-                        rs.AddResult(v5wb.Range("D" & i).Formula = "=IF(B" & i & "<=C" & i & ",""○"",""×"")")
+                        rs.AddResult(sheet.Range("D" & i).Formula = "=IF(B" & i & "<=C" & i & ",""○"",""×"")")
                     End If
                 Next
                 ' =IF で始まってはいけない
-                rs.AddResult(Not clsOfficeQuest.BeginWith(v5wb.Range("D5").Formula, "=IF"))
-                rs.AddResult(Not clsOfficeQuest.BeginWith(v5wb.Range("D11").Formula, "=IF"))
-                rs.AddResult(Not clsOfficeQuest.BeginWith(v5wb.Range("C6").Formula, "=IF"))
-                rs.AddResult(Not clsOfficeQuest.BeginWith(v5wb.Range("E10").Formula, "=IF"))
+                rs.AddResult(Not clsOfficeQuest.BeginWith(sheet.Range("D5").Formula, "=IF"))
+                rs.AddResult(Not clsOfficeQuest.BeginWith(sheet.Range("D11").Formula, "=IF"))
+                rs.AddResult(Not clsOfficeQuest.BeginWith(sheet.Range("C6").Formula, "=IF"))
+                rs.AddResult(Not clsOfficeQuest.BeginWith(sheet.Range("E10").Formula, "=IF"))
             Else
                 rs.AddResult(False)
             End If
@@ -49,8 +49,8 @@ Public Class Q1_04
                 Dim j As Integer
                 ' j takes the values 7 and 9. D6's fill must differ from D7 and from D9.
                 For j = 7 To 10 Step 2
-                    rs.AddResult(CType(v5wb.Range("D6").Interior.Color, Integer) <> _
-                                 CType(v5wb.Range("D" & j).Interior.Color, Integer))
+                    rs.AddResult(CType(sheet.Range("D6").Interior.Color, Integer) <> _
+                                 CType(sheet.Range("D" & j).Interior.Color, Integer))
                 Next
             End If
         Catch ex As Exception

@@ -48,11 +48,11 @@ Public Class Q1_15
             ' A picture passes only when one image layer carries both the diffused glow effect and
             ' background removal. Effects split across different pictures fail.
             For Each objNode As XmlNode In objConf.SelectNodes("//xdr:pic", objNSM)
-                Dim gl As XmlNode = objNode.SelectSingleNode("./xdr:blipFill/a:blip/a:extLst/a:ext/a14:imgProps/a14:imgLayer", objNSM)
-                If Not IsNothing(gl) Then
-                    Dim gl2 As XmlNode = gl.SelectSingleNode("./a14:imgEffect/a14:artisticGlowDiffused", objNSM)
-                    Dim bg3 As XmlNode = gl.SelectSingleNode("./a14:imgEffect/a14:backgroundRemoval", objNSM)
-                    If Not IsNothing(gl2) And Not IsNothing(bg3) Then
+                Dim layer As XmlNode = objNode.SelectSingleNode("./xdr:blipFill/a:blip/a:extLst/a:ext/a14:imgProps/a14:imgLayer", objNSM)
+                If Not IsNothing(layer) Then
+                    Dim glow As XmlNode = layer.SelectSingleNode("./a14:imgEffect/a14:artisticGlowDiffused", objNSM)
+                    Dim backgroundRemoval As XmlNode = layer.SelectSingleNode("./a14:imgEffect/a14:backgroundRemoval", objNSM)
+                    If Not IsNothing(glow) And Not IsNothing(backgroundRemoval) Then
                         bGlow = True
                         Exit For
                     End If

@@ -48,23 +48,23 @@ Public Class Q1_19
             ' found.
             xm.LoadXml(My.Computer.FileSystem.ReadAllText(IO.Path.Combine(expath, "xl\drawings\drawing1.xml")))
             'DARのアートがあるか？
-            Dim DARxml As Boolean = False
-            Dim DARPic As XmlNode
+            Dim isEffectFound As Boolean = False
+            Dim layer As XmlNode
 
             ' Passes when any picture has both the saturation and the colour-temperature effect on
             ' the same image layer.
             For Each Node As XmlNode In xm.SelectNodes("//xdr:pic", ns)
-                DARPic = Node.SelectSingleNode("./xdr:blipFill/a:blip/a:extLst/a:ext/a14:imgProps/a14:imgLayer", ns)
-                If Not IsNothing(DARPic) Then
-                    Dim xNode_temp As XmlNode = DARPic.SelectSingleNode("./a14:imgEffect/a14:saturation[@sat='200000']", ns)
-                    Dim xtn As XmlNode = DARPic.SelectSingleNode("./a14:imgEffect/a14:colorTemperature[@colorTemp='5300']", ns)
-                    If Not IsNothing(xtn) And Not IsNothing(xNode_temp) Then
-                        DARxml = True
+                layer = Node.SelectSingleNode("./xdr:blipFill/a:blip/a:extLst/a:ext/a14:imgProps/a14:imgLayer", ns)
+                If Not IsNothing(layer) Then
+                    Dim saturation As XmlNode = layer.SelectSingleNode("./a14:imgEffect/a14:saturation[@sat='200000']", ns)
+                    Dim colorTemperature As XmlNode = layer.SelectSingleNode("./a14:imgEffect/a14:colorTemperature[@colorTemp='5300']", ns)
+                    If Not IsNothing(colorTemperature) And Not IsNothing(saturation) Then
+                        isEffectFound = True
                         Exit For
                     End If
                 End If
             Next
-            result.AddResult(DARxml)
+            result.AddResult(isEffectFound)
 
         Catch Ex As Exception
             result.AddResult(False)

@@ -35,12 +35,12 @@ Inherits clsExcelQuest
 
         Try
             'PDFファイルの存在チェック
-            Dim filePdf1_W7 As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(IO.Path.Combine(StudyCurrentFolderPath, "調査結果.pdf"))
-            r.AddResult(filePdf1_W7.Exists)
+            Dim pdfFile As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(IO.Path.Combine(StudyCurrentFolderPath, "調査結果.pdf"))
+            r.AddResult(pdfFile.Exists)
 
             ' Length is read only after the file is found.
             If r.IsRight Then
-                Dim len As Long = filePdf1_W7.Length
+                Dim len As Long = pdfFile.Length
                 ' The accepted PDF size depends on the OS: 76000 to 79000 bytes outside XP and
                 ' 72000 to 75000 bytes on XP, both inclusive.
                 If Not clsMosBase.IsWinXP Then

@@ -70,13 +70,13 @@ Inherits clsExcelQuest
             End If
             r.AddResult(CInt(VIEW_XPS) = 0)
 
-            Dim fileRight350 As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(IO.Path.Combine(StudyCurrentFolderPath, "観測記録.xps"))
-            r.AddResult(fileRight350.Exists)
+            Dim xpsFile As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(IO.Path.Combine(StudyCurrentFolderPath, "観測記録.xps"))
+            r.AddResult(xpsFile.Exists)
 
             ' r.IsRight covers both the registry and existence checks, so Length is read only
             ' after both pass.
             If r.IsRight Then
-                Dim len As Long = fileRight350.Length
+                Dim len As Long = xpsFile.Length
                 If Not clsMosBase.IsWinXP Then
                     ' Outside XP either of two size windows is accepted. XP uses one wider window.
                     r.AddResult(((len > 216500L) And (len < 220000L)) Or ((len > 157000L) And (len < 160500L)))

@@ -23,7 +23,7 @@ Public Class Q3_07
             With CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel._Worksheet)
                 ' This checks the second shape by index, so shape order matters. With fewer than
                 ' two shapes an exception is thrown and the step fails.
-                r.AddResult(.Shapes.Range(2).AutoShapeType = 5)
+                r.AddResult(.Shapes.Range(2).AutoShapeType = Office.Core.MsoAutoShapeType.msoShapeRoundedRectangle)
             End With
         Catch ex As Exception
             r.AddResult(False)

@@ -12,7 +12,7 @@ Public Class Q3_10
             ' The first tab must match both the colour index and the theme colour. The second tab
             ' must have no colour.
             r.AddResult(tab1.ColorIndex = 55)
-            r.AddResult(tab1.ThemeColor = 5)
+            r.AddResult(tab1.ThemeColor = Excel.XlThemeColor.xlThemeColorAccent1)
             r.AddResult(tab2.ColorIndex = Excel.XlColorIndex.xlColorIndexNone)
             r.AddResult(tab2.ThemeColor = 0)
         Catch ex As Exception

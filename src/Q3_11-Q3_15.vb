@@ -170,24 +170,24 @@ Public Class Q3_13
     Protected Overrides Function Mark2() As Boolean
         Dim rslt As New clsResult
         Try
-            Dim formula As Excel.FormatCondition
+            Dim condition As Excel.FormatCondition
             With CType(_Excel.App.ActiveWorkbook.Sheets(1), Excel.Worksheet)
                 ' Exactly one rule must touch J6:J36. Extra or overlapping rules fail here.
                 If .Range("J6:j36").FormatConditions.Count = 1 Then
-                    formula = CType(.Range("J6:J36").FormatConditions.Item(1), Excel.FormatCondition)
-                    rslt.AddResult(formula.Type = Excel.XlFormatConditionType.xlCellValue)
+                    condition = CType(.Range("J6:J36").FormatConditions.Item(1), Excel.FormatCondition)
+                    rslt.AddResult(condition.Type = Excel.XlFormatConditionType.xlCellValue)
                     ' The formula stores the text with quotes, so the quotes are doubled in
                     ' this literal.
-                    rslt.AddResult(formula.Formula1 = "=""未処理""")
-                    rslt.AddResult(formula.Operator = Excel.XlFormatConditionOperator.xlEqual)
-                    rslt.AddResult(formula.StopIfTrue = False)
-                    rslt.AddResult(formula.Font.Bold)
-                    rslt.AddResult(formula.Font.Italic = False)
-                    rslt.AddResult(formula.Font.Color = &HFF)
-                    rslt.AddResult(formula.Font.TintAndShade = 0.0)
-                    rslt.AddResult(formula.AppliesTo.Columns.Count = 1)
+                    rslt.AddResult(condition.Formula1 = "=""未処理""")
+                    rslt.AddResult(condition.Operator = Excel.XlFormatConditionOperator.xlEqual)
+                    rslt.AddResult(condition.StopIfTrue = False)
+                    rslt.AddResult(condition.Font.Bold)
+                    rslt.AddResult(condition.Font.Italic = False)
+                    rslt.AddResult(condition.Font.Color = &HFF)
+                    rslt.AddResult(condition.Font.TintAndShade = 0.0)
+                    rslt.AddResult(condition.AppliesTo.Columns.Count = 1)
                     ' One column by 31 rows is J6:J36, because 36 - 6 + 1 = 31.
-                    rslt.AddResult(formula.AppliesTo.Rows.Count = 31)
+                    rslt.AddResult(condition.AppliesTo.Rows.Count = 31)
                 Else
                     rslt.AddResult(False)
                 End If

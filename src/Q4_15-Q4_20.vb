@@ -369,15 +369,15 @@ Public Class Q4_19 : Inherits clsExcelQuest
         Try
             Dim wsTo As Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets("開始日一覧")
             Dim wsFrom As Excel.Worksheet = _Excel.App.ActiveWorkbook.Sheets("講座一覧")
-            ' This covers 35 columns times 2 rows. Every cell must be a link to the same address
+            ' This covers 35 rows times 2 columns. Every cell must be a link to the same address
             ' on the source sheet.
-            For colNum As Integer = 4 To 38
-                For rowNum As Integer = 2 To 3
-                    Dim rangeString As String = GetRangeString(rowNum, colNum)
+            For rowNum As Integer = 4 To 38
+                For colNum As Integer = 2 To 3
+                    Dim rangeString As String = GetRangeString(colNum, rowNum)
                     result.AddResult(CStr(wsTo.Range(rangeString).Formula) = "=講座一覧!" & rangeString)
-                    ' Even-numbered columns must also not match the source cell under
+                    ' Even-numbered rows must also not match the source cell under
                     ' CompRangeStatuses.All.
-                    If colNum Mod 2 = 0 Then
+                    If rowNum Mod 2 = 0 Then
                         result.AddResult(Not CompRange(wsTo.Range(rangeString), wsFrom.Range(rangeString), CompRangeStatuses.All))
                     End If
                 Next

@@ -129,6 +129,7 @@ Namespace Microsoft.Office.Interop.Excel
     End Enum
 
     Public Enum XlThemeColor
+        xlThemeColorAccent1 = 5
         xlThemeColorAccent2 = 6
         xlThemeColorAccent3 = 7
         xlThemeColorAccent4 = 8
