@@ -1,6 +1,5 @@
 Imports Microsoft.Office.Core
 Imports Excel = Microsoft.Office.Interop.Excel
-Imports xlsPivot = Microsoft.Office.Interop.Excel.PivotTable
 
 ''' <remarks>4-15 : page setup</remarks>
 Public Class Q4_15 : Inherits clsExcelQuest
@@ -202,8 +201,8 @@ Public Class Q4_17 : Inherits clsExcelQuest
                     For rowNo As Integer = 4 To 14
                         ' Every row from 4 to 14 must belong to exactly one sparkline group.
                         ' Markers are then read from that group.
-                        result.AddResult(.Range("N" & CType(rowNo, String)).SparklineGroups.Count = 1)
-                        result.AddResult(.Range("N" & CType(rowNo, String)).SparklineGroups(1).Points.Markers.Visible)
+                        result.AddResult(.Range("N" & rowNo).SparklineGroups.Count = 1)
+                        result.AddResult(.Range("N" & rowNo).SparklineGroups(1).Points.Markers.Visible)
                     Next
                 Else
                     result.AddResult(False)

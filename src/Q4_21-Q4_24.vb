@@ -12,17 +12,16 @@ Public Class Q4_21
         Dim _Result As New clsResult
         Dim xlRange As Excel.Range
         Dim xlSheet As Excel._Worksheet
-        Dim xlBookStartAbs As Boolean
-        Dim xlLastAbs As Boolean
-        Dim xlLastExtend As Boolean
-        Dim r As Integer
+        Dim firstArgRowsAbsolute As Boolean
+        Dim secondArgRowsAbsolute As Boolean
+        Dim thirdArgRowsAbsolute As Boolean
         Dim c As Integer
 
         Try
             xlSheet = _Excel.App.ActiveWorkbook.Sheets("19歳以上")
-            xlBookStartAbs = False
-            xlLastAbs = False
-            xlLastExtend = False
+            firstArgRowsAbsolute = False
+            secondArgRowsAbsolute = False
+            thirdArgRowsAbsolute = False
 
             xlRange = xlSheet.Range("D4")
             ' D4 may use AVERAGEIF or AVERAGEIFS. Each accepted text sets flags that fix how the
@@ -32,18 +31,18 @@ Public Class Q4_21
                 '絶対参照判定
                 If xlRange.Formula = "=AVERAGEIF($C$7:$C$36,$C$4,D7:D36)" Then
                     '列行ともに絶対
-                    xlBookStartAbs = True
-                    xlLastAbs = True
+                    firstArgRowsAbsolute = True
+                    secondArgRowsAbsolute = True
                     _Result.AddResult(True)
                 ElseIf xlRange.Formula = "=AVERAGEIF($C$7:$C$36,$C$4,D$7:D$36)" Then
                     '範囲は列行ともに絶対、終端セルは行のみ絶対
-                    xlBookStartAbs = True
-                    xlLastAbs = True
-                    xlLastExtend = True
+                    firstArgRowsAbsolute = True
+                    secondArgRowsAbsolute = True
+                    thirdArgRowsAbsolute = True
                     _Result.AddResult(True)
                 ElseIf xlRange.Formula = "=AVERAGEIF($C7:$C36,$C4,D$7:D$36)" Then
                     '範囲は相対、終端セルは行のみ絶対
-                    xlLastExtend = True
+                    thirdArgRowsAbsolute = True
                     _Result.AddResult(True)
                 ElseIf xlRange.Formula = "=AVERAGEIF($C7:$C36,$C4,D7:D36)" Then
                     '範囲は相対、終端セルは相対
@@ -55,21 +54,21 @@ Public Class Q4_21
                 ' The copies are compared only after D4 was accepted, because their expected text
                 ' is built from the flags D4 set.
                 If _Result.IsRight Then
-                    For r = 5 To 8
+                    For c = 5 To 8
                         With _Result
-                            ' Column 3 with rows 7, 36 and 4 mirrors C7:C36 and C4 in D4. In this
-                            ' branch xlBookStartAbs governs the criteria range, xlLastAbs the
-                            ' criterion cell and xlLastExtend the averaged range.
-                            .AddResult(xlSheet.Range(GetRangeString(r, 4)).Formula = "=AVERAGEIF(" _
-                                          & GetRangeString(3, 7, True, xlBookStartAbs) _
+                            ' Column 3 with rows 7, 36 and 4 mirrors C7:C36 and C4 in D4. The flags
+                            ' follow the AVERAGEIF argument order: criteria range, criterion cell,
+                            ' averaged range.
+                            .AddResult(xlSheet.Range(GetRangeString(c, 4)).Formula = "=AVERAGEIF(" _
+                                          & GetRangeString(3, 7, True, firstArgRowsAbsolute) _
                                           & ":" _
-                                          & GetRangeString(3, 36, True, xlBookStartAbs) _
+                                          & GetRangeString(3, 36, True, firstArgRowsAbsolute) _
                                           & "," _
-                                          & GetRangeString(3, 4, True, xlLastAbs) _
+                                          & GetRangeString(3, 4, True, secondArgRowsAbsolute) _
                                           & "," _
-                                          & GetRangeString(r, 7, False, xlLastExtend) _
+                                          & GetRangeString(c, 7, False, thirdArgRowsAbsolute) _
                                           & ":" _
-                                          & GetRangeString(r, 36, False, xlLastExtend) _
+                                          & GetRangeString(c, 36, False, thirdArgRowsAbsolute) _
                                           & ")")
                         End With
                     Next
@@ -77,21 +76,21 @@ Public Class Q4_21
             Else
                 If xlRange.Formula = "=AVERAGEIFS(D7:D36,$C$7:$C$36,$C$4)" Then
                     '範囲は列行ともに相対、検索範囲は絶対、検査値は絶対
-                    xlLastAbs = True
-                    xlLastExtend = True
+                    secondArgRowsAbsolute = True
+                    thirdArgRowsAbsolute = True
                     _Result.AddResult(True)
                 ElseIf xlRange.Formula = "=AVERAGEIFS(D7:D36,$C7:$C36,$C4)" Then
                     '範囲は列行ともに相対、検索範囲は相対、検査値は相対
                     _Result.AddResult(True)
                 ElseIf xlRange.Formula = "=AVERAGEIFS(D$7:D$36,$C$7:$C$36,$C$4)" Then
                     '範囲は行のみ絶対、検索範囲は絶対、検査値は絶対
-                    xlBookStartAbs = True
-                    xlLastAbs = True
-                    xlLastExtend = True
+                    firstArgRowsAbsolute = True
+                    secondArgRowsAbsolute = True
+                    thirdArgRowsAbsolute = True
                     _Result.AddResult(True)
                 ElseIf xlRange.Formula = "=AVERAGEIFS(D$7:D$36,$C7:$C36,$C4)" Then
                     '範囲は行のみ絶対、検索範囲は相対、検査値は相対
-                    xlBookStartAbs = True
+                    firstArgRowsAbsolute = True
                     _Result.AddResult(True)
                 Else
                     _Result.AddResult(False)
@@ -100,19 +99,18 @@ Public Class Q4_21
                 If _Result.IsRight Then
                     For c = 5 To 8
                         With _Result
-                            ' Here the flags change roles to follow the AVERAGEIFS argument order:
-                            ' xlBookStartAbs governs the averaged range, xlLastAbs the criteria
-                            ' range and xlLastExtend the criterion cell.
+                            ' Here the flags follow the AVERAGEIFS argument order: averaged range,
+                            ' criteria range, criterion cell.
                             .AddResult(xlSheet.Range(GetRangeString(c, 4)).Formula = "=AVERAGEIFS(" _
-                                      & GetRangeString(c, 7, False, xlBookStartAbs) _
+                                      & GetRangeString(c, 7, False, firstArgRowsAbsolute) _
                                       & ":" _
-                                      & GetRangeString(c, 36, False, xlBookStartAbs) _
+                                      & GetRangeString(c, 36, False, firstArgRowsAbsolute) _
                                       & "," _
-                                      & GetRangeString(3, 7, True, xlLastAbs) _
+                                      & GetRangeString(3, 7, True, secondArgRowsAbsolute) _
                                       & ":" _
-                                      & GetRangeString(3, 36, True, xlLastAbs) _
+                                      & GetRangeString(3, 36, True, secondArgRowsAbsolute) _
                                       & "," _
-                                      & GetRangeString(3, 4, True, xlLastExtend) _
+                                      & GetRangeString(3, 4, True, thirdArgRowsAbsolute) _
                                       & ")")
                         End With
                     Next

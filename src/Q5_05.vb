@@ -11,7 +11,6 @@ Public Class Q5_05 : Inherits clsExcelQuest
         Try
             Dim objWb As Excel.Workbook = _Excel.App.ActiveWorkbook
             Dim isExists As Boolean = False
-            Dim sheet_count As Integer = objWb.Worksheets.Count
             For Each objWs As Excel.Worksheet In objWb.Worksheets
                 ' An empty sheet's UsedRange is just A1, so more than one cell means data was
                 ' entered.

@@ -641,8 +641,4 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
     End Class
 
-    ''' <summary>Stand-in for Excel's PivotTable; the code only names the type.</summary>
-    Public Class PivotTable
-    End Class
-
 End Namespace
