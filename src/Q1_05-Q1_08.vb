@@ -23,16 +23,16 @@ Public Class Q1_05
     Protected Overrides Function Mark1() As Boolean
         Dim res As New clsResult
         Try
-            Dim other As Workbook = Nothing
+            Dim org As Workbook = Nothing
             For Each wk As Workbook In _Excel.App.Workbooks
                 If wk.Name = _ExamQuest.FileName Then
-                    other = wk
+                    org = wk
                     Exit For
                 End If
             Next
 
-            If Not IsNothing(other) Then
-                Dim ws As Worksheet = other.Sheets("関西")
+            If Not IsNothing(org) Then
+                Dim ws As Worksheet = org.Sheets("関西")
                 ' Exact text match, so the $ on the column of J4 must be placed just as written
                 ' and nowhere else.
                 res.AddResult((CStr(ws.Range("B12").Formula) = "=B4/$J4"))
