@@ -317,8 +317,8 @@ Public Class Q3_24 : Inherits clsExcelQuest
     End Function
     Protected Overrides Function Mark2() As Boolean
         
-        Dim my10Window As Excel.Window = Nothing
-        Dim my11Window As Excel.Window = Nothing
+        Dim myWindow1 As Excel.Window = Nothing
+        Dim myWindow2 As Excel.Window = Nothing
         
         
         Dim myResult As New clsResult
@@ -329,39 +329,39 @@ Public Class Q3_24 : Inherits clsExcelQuest
                 ' Excel captions a workbook's extra windows "name:1" and "name:2". Despite the
                 ' variable names, they identify window numbers, not the sheet each window shows.
                 If myWindow.Caption = _ExamQuest.FileName & ":1" Then
-                    my10Window = myWindow
+                    myWindow1 = myWindow
                 End If
                 
                 If myWindow.Caption = _ExamQuest.FileName & ":2" Then
-                    my11Window = myWindow
+                    myWindow2 = myWindow
                 End If
             Next
             
             ' Exactly two windows may be open in the whole Excel application, so a third window of
             ' any workbook fails the task.
-            If Not IsNothing(my10Window) And Not IsNothing(my11Window) And _Excel.App.Windows.Count = 2 Then
+            If Not IsNothing(myWindow1) And Not IsNothing(myWindow2) And _Excel.App.Windows.Count = 2 Then
                 
                 ' Either sheet may sit in either window, as long as one window shows 10月 and the
                 ' other 11月.
-                myResult.AddResult((DirectCast(my10Window.ActiveSheet, Excel._Worksheet).Name = "10月" _
-                                    And DirectCast(my11Window.ActiveSheet, Excel._Worksheet).Name = "11月") _
-                                   Or (DirectCast(my10Window.ActiveSheet, Excel._Worksheet).Name = "11月" _
-                                       And DirectCast(my11Window.ActiveSheet, Excel._Worksheet).Name = "10月"))
+                myResult.AddResult((DirectCast(myWindow1.ActiveSheet, Excel._Worksheet).Name = "10月" _
+                                    And DirectCast(myWindow2.ActiveSheet, Excel._Worksheet).Name = "11月") _
+                                   Or (DirectCast(myWindow1.ActiveSheet, Excel._Worksheet).Name = "11月" _
+                                       And DirectCast(myWindow2.ActiveSheet, Excel._Worksheet).Name = "10月"))
                 
                 ' The windows must be stacked vertically with the same left edge and width. The
                 ' lower window must start at the upper one's bottom edge, or up to 2 points below
                 ' it. For example, with the upper window at Top 0 and Height 200, the lower Top
                 ' must be 200 to 202.
-                If my10Window.Top < my11Window.Top Then
-                    myResult.AddResult(my10Window.Left = my11Window.Left)
-                    myResult.AddResult(my10Window.Width = my11Window.Width)
-                    myResult.AddResult(my11Window.Top >= my10Window.Top + my10Window.Height)
-                    myResult.AddResult(my11Window.Top <= my10Window.Top + my10Window.Height + 2)
-                ElseIf my11Window.Top < my10Window.Top Then
-                    myResult.AddResult(my10Window.Left = my11Window.Left)
-                    myResult.AddResult(my10Window.Width = my11Window.Width)
-                    myResult.AddResult(my10Window.Top >= my11Window.Top + my11Window.Height)
-                    myResult.AddResult(my10Window.Top <= my11Window.Top + my11Window.Height + 2)
+                If myWindow1.Top < myWindow2.Top Then
+                    myResult.AddResult(myWindow1.Left = myWindow2.Left)
+                    myResult.AddResult(myWindow1.Width = myWindow2.Width)
+                    myResult.AddResult(myWindow2.Top >= myWindow1.Top + myWindow1.Height)
+                    myResult.AddResult(myWindow2.Top <= myWindow1.Top + myWindow1.Height + 2)
+                ElseIf myWindow2.Top < myWindow1.Top Then
+                    myResult.AddResult(myWindow1.Left = myWindow2.Left)
+                    myResult.AddResult(myWindow1.Width = myWindow2.Width)
+                    myResult.AddResult(myWindow1.Top >= myWindow2.Top + myWindow2.Height)
+                    myResult.AddResult(myWindow1.Top <= myWindow2.Top + myWindow2.Height + 2)
                 Else
                     
                     ' Equal tops, as with side-by-side windows, never count as stacked.
