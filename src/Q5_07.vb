@@ -33,8 +33,7 @@ Public Class Q5_07 : Inherits clsExcelQuest
                     oRes.AddResult(fcon.IconCriteria(4).Type = Excel.XlConditionValueTypes.xlConditionValuePercent)
                     oRes.AddResult(fcon.IconCriteria(4).Value = 75)
 
-                    'アイコンスタイル 3-Colored Flags
-                    oRes.AddResult(fcon.IconSet.ID = 12)
+                    oRes.AddResult(fcon.IconSet.ID = Excel.XlIconSet.xl4CRV)
 
                     '適用先の参照が「=$H$4:$H$43」
                     oRes.AddResult(fcon.AppliesTo.Columns.Count = 1) 'H列のみ

@@ -80,6 +80,7 @@ Namespace Microsoft.Office.Interop.Excel
     End Enum
 
     Public Enum XlIconSet
+        xl4CRV = 12
         xl5Arrows = 14
     End Enum
 
