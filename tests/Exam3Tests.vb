@@ -150,7 +150,7 @@ Public Class Exam3Tests
         Using t As New TaskRun("Q3_10")
             Dim ws = t.Sheets("Sheet2", "Sheet3", "2010年度", "2011年度")
             ws(2).Tab.ColorIndex = 55
-            ws(2).Tab.ThemeColor = 5
+            ws(2).Tab.ThemeColor = Excel.XlThemeColor.xlThemeColorAccent1
             ws(2).Range("A1:B2").Value = 1
             ws(3).Range("A1:B2").Value = 1
             Assert.Equal({True, True}, t.Grade())

@@ -111,7 +111,7 @@ Public Class Exam5Tests
         Using t As New TaskRun("Q5_07")
             Dim ws = t.Sheets("成績")(0)
             Dim icons As Excel.IconSetCondition = ws.Range("H4:H43").FormatConditions.AddIconSetCondition()
-            icons.IconSet.ID = 12
+            icons.IconSet.ID = Excel.XlIconSet.xl4CRV
             For i = 2 To 4
                 icons.IconCriteria(i).Value = (i - 1) * 25
             Next
