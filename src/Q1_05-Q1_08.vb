@@ -259,8 +259,7 @@ Public Class Q1_08
         Try
             Dim xml As New Xml.XmlDocument
             Dim nsmgr As Xml.XmlNamespaceManager
-            Dim nametable As Xml.XmlNameTable = xml.NameTable
-            nsmgr = New Xml.XmlNamespaceManager(nametable)
+            nsmgr = New Xml.XmlNamespaceManager(xml.NameTable)
             clsXml.AddNamespace(nsmgr)
 
             outFolder = clsExcelQuest.WriteExcelXML(_Excel.App)

@@ -29,8 +29,7 @@ Public Class Q1_15
         Try
             Dim bGlow As Boolean
             Dim objConf As XmlDocument = New XmlDocument
-            Dim objNames As XmlNameTable = objConf.NameTable
-            Dim objNSM As New XmlNamespaceManager(objNames)
+            Dim objNSM As New XmlNamespaceManager(objConf.NameTable)
             clsXml.AddNamespace(objNSM)
 
             ExPath = WriteExcelXML(_Excel.App)

@@ -31,8 +31,7 @@ Public Class Q1_19
 
         Try
             Dim xm As New XmlDocument()
-            Dim nt As XmlNameTable = xm.NameTable
-            Dim ns As XmlNamespaceManager = New XmlNamespaceManager(nt)
+            Dim ns As XmlNamespaceManager = New XmlNamespaceManager(xm.NameTable)
             ' The xdr, a and a14 prefixes used in the XPath below must be registered here. An
             ' unknown prefix throws, and the Catch records a failure.
             clsXml.AddNamespace(ns)

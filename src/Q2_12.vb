@@ -35,10 +35,8 @@ Public Class Q2_12
         Try
             Dim ns As XmlNamespaceManager
             Dim xml As XmlDocument
-            Dim nt As XmlNameTable
             xml = New XmlDocument()
-            nt = xml.NameTable
-            ns = New XmlNamespaceManager(nt)
+            ns = New XmlNamespaceManager(xml.NameTable)
             clsXml.AddNamespace(ns)
 
             'ファイルを拡張子xlsxに変えてDLLで解凍する

@@ -9,8 +9,7 @@ Public Class Q3_09
         Dim s As String = ""
         Try
             Dim xmldoc As New System.Xml.XmlDocument
-            Dim nt As System.Xml.XmlNameTable = xmldoc.NameTable
-            Dim ns As XmlNamespaceManager = New XmlNamespaceManager(nt)
+            Dim ns As XmlNamespaceManager = New XmlNamespaceManager(xmldoc.NameTable)
 
             clsXml.AddNamespace(ns)
 

@@ -361,15 +361,13 @@ Public Class Q4_13
 
         Try
             Dim docXml As XmlDocument
-            Dim nt As XmlNameTable
             Dim nsmgr As XmlNamespaceManager
             Dim nodePos, nodeText As XmlNode
 
             Try
                 '一時ファイル格納フォルダの作成
                 docXml = New XmlDocument
-                nt = docXml.NameTable
-                nsmgr = New XmlNamespaceManager(nt)
+                nsmgr = New XmlNamespaceManager(docXml.NameTable)
                 clsXml.AddNamespace(nsmgr)
                 PathUnzip = WriteExcelXML(_Excel.App)
                 ' An empty path means the workbook XML could not be written. Returning here still
@@ -379,8 +377,7 @@ Public Class Q4_13
                 End If
 
                 'Chart1.xmlを読み込み
-                Dim s As String = My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(PathUnzip, "xl\charts\chart1.xml"))
-                docXml.LoadXml(s)
+                docXml.LoadXml(My.Computer.FileSystem.ReadAllText(System.IO.Path.Combine(PathUnzip, "xl\charts\chart1.xml")))
 
                 Dim sFlg As Boolean = False
                 ' axPos tells the value axes apart, and "b" is the bottom position. The search

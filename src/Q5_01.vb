@@ -69,8 +69,7 @@ Public Class Q5_01
             Dim FoundEffect As Boolean = False
             Try
                 Dim doc As New XmlDocument
-                Dim t As Xml.XmlNameTable = doc.NameTable
-                Dim nsmanager As XmlNamespaceManager = New XmlNamespaceManager(t)
+                Dim nsmanager As XmlNamespaceManager = New XmlNamespaceManager(doc.NameTable)
                 clsXml.AddNamespace(nsmanager)
                 ' The workbook is written out as XML parts under FilePath. An empty path means
                 ' that failed, and the Finally block still runs.

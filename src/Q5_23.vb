@@ -12,12 +12,10 @@ Public Class Q5_23
             Dim FlagRight As Boolean
             Dim MyDocument As New Xml.XmlDocument
             Dim NsMgr As Xml.XmlNamespaceManager
-            Dim Table As Xml.XmlNameTable
             Dim Nodes As Xml.XmlNodeList
             Dim tmpClsResult(3 - 1) As clsResult
 
-            Table = MyDocument.NameTable
-            NsMgr = New Xml.XmlNamespaceManager(Table)
+            NsMgr = New Xml.XmlNamespaceManager(MyDocument.NameTable)
             clsXml.AddNamespace(NsMgr)
 
 
