@@ -44,8 +44,7 @@ Public Class Q1_17
                 ' Terms split on "+" may come in any order and with spaces. Each must match one
                 ' quarter reference exactly and is removed once matched, so a repeated term fails.
                 If s.IndexOf("=") = 0 Then
-                    Dim tmp As String = s.Substring(1)
-                    For Each Item As String In tmp.Split("+"c)
+                    For Each Item As String In s.Substring(1).Split("+"c)
                         Dim item2 As String = Item.Trim()
                         If L.Contains(item2) Then
                             L.Remove(item2)
