@@ -37,7 +37,6 @@ Public Class Q0_00
     ''' Mark1 creates _r, which Mark2 and Mark3 also use, so Mark1 must run first.
     ''' </summary>
     Protected Overrides Function Mark1() As Boolean
-        _r = Nothing
         _r = New Random(DateTime.Now.GetHashCode)
         ' Next(0, 2) returns 0 or 1, so each mark is a coin flip.
         Return _r.Next(0, 2) = 1
